@@ -29,9 +29,8 @@ Partial Public Class mFrmSK3002
         Dim decUriKei_Kake As Decimal
         Dim decZenUriKei_Kake As Decimal
 
-        ' gItemData.intMaker is never set in this method. Every gdtbWork lookup uses the maker
-        ' left in gItemData by the previous step, so that maker must already belong to dROW.
         gItemData.intTENPO = dROW.Item("GTENPO")
+        gItemData.intMaker = dROW.Item("GMAKER")
 
         decUriKei_Kake = 0
         decZenUriKei_Kake = 0
@@ -567,7 +566,7 @@ Partial Public Class mFrmSK3002
 
 
                 '店単位に集計
-                If gblnItemTenpo = True Then
+                If gblnItemTenpo = True And CInt(drMAIN.Item("TENPO")) <> 99999 Then
                     'キーセット
                     gItemData.intMaker = 999999999
                     strKEY(0) = gItemData.intGrup
@@ -590,7 +589,7 @@ Partial Public Class mFrmSK3002
                 End If
 
                 ' グルップ計のカウント処理
-                If gblnGrup = True Then
+                If gblnGrup = True And CInt(drMAIN.Item("TENPO")) = 99999 And CInt(drMAIN.Item("GRUP")) <> 999 Then
                     'キーセット
                     gItemData.intTENPO = 99999
                     ' This key still uses the row's own group because the block above changed only
@@ -618,7 +617,7 @@ Partial Public Class mFrmSK3002
                 End If
 
                 'AllTenpo計集計
-                If gblnAllTenpo = True Then
+                If gblnAllTenpo = True And CInt(drMAIN.Item("GRUP")) = 999 Then
                     'キーセット
                     gItemData.intGrup = 999
                     ' All three parts of the key are reset here, so this block does not depend on

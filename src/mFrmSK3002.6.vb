@@ -234,9 +234,7 @@ Partial Public Class mFrmSK3002
         FrmMeisai.ShowDialog()
         FrmMeisai = Nothing
 
-        ' Unlike the other 前年 subs, the first fetch here goes straight to dtbMain rather than
-        ' dtbWork.
-        Call subdtbData_To_dtbMain_Syori(1)   '４半期データ
+        Call subdtbData_To_dtbWork_Syori(1)   '４半期データ
         
         '前年同月の４半期単位
         'プログレスバー表示

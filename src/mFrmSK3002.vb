@@ -302,6 +302,7 @@ Partial Public Class mFrmSK3002
         gintIni会社 = gobjCommDB.Xml初期設定.Xml会社
         gintIni店舗 = gobjCommDB.Xml初期設定.Xml店舗
         gstrIni名称 = gobjCommDB.Xml初期設定.Xml名称
+        gstrName = gstrIni名称
         gintIni端末 = gobjCommDB.Xml初期設定.Xml端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
 
