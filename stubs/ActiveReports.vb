@@ -182,7 +182,7 @@ Namespace DataDynamics.ActiveReports
             ' Lays a formatted section out, starting a page where it does not fit.
             Dim subPlace As Action(Of Section) =
                 Sub(sec)
-                    If Not sec.Visible Then Return
+                    If Not sec.Visible OrElse (sec.Height <= 0 AndAlso Not sec.NewPageBefore) Then Return
                     If sngY + sec.Height > msngPageHeight - C_MARGIN OrElse (sec.NewPageBefore AndAlso sngY > C_MARGIN + fncRepeatHeight(lstHeader)) Then
                         Document.Pages.Add(New Document.Page)
                         sngY = C_MARGIN

@@ -76,6 +76,18 @@ Namespace Frmプリント範囲
             Controls.Add(CntFP)
         End Sub
 
+        ''' <summary>
+        ''' Shows the screen. Under Mono a disabled form ignores Close, and the program's host form is
+        ''' disabled and closes right after this screen, so the forms behind it are enabled again.
+        ''' </summary>
+        Public Shadows Function ShowDialog() As DialogResult
+            Dim objResult As DialogResult = MyBase.ShowDialog()
+            For Each frm As Form In Application.OpenForms
+                frm.Enabled = True
+            Next
+            Return objResult
+        End Function
+
         ''' <summary>Lets the F-keys through; Fkey says which of them raise Frmプリント範囲_Out.</summary>
         Public Sub subFkey_Function()
             KeyPreview = True
