@@ -1192,8 +1192,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
     End Sub
     ''' <summary>
     ''' Recomputes the ratio boxes of the store footer from the footer amounts, which the layout
-    ''' fills. The divisor row comes from gdtbTenpoTotal, keyed on mRow_Main, the row FetchData
-    ''' stored last. Each amount box is read back with CDec on its Text, so it must hold text that
+    ''' fills. The divisor row comes from gdtbTenpoTotal, keyed on the group's last detail line
+    ''' (FetchData has already read the next group's row when the footer is formatted). Each amount box is read back with CDec on its Text, so it must hold text that
     ''' converts to a number; empty text throws.
     ''' </summary>
     Private Sub GrpFTENPO_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GrpFTENPO.Format
@@ -1203,9 +1203,9 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
 
         Dim dte開始日付 As Date
         Dim dte終了日付 As Date
-        ' The footer's divisor row is found by the keys of the row FetchData stored last.
-        oAryData(0) = mRow_Main("GRUP")   '集計数(企画店)
-        oAryData(1) = mRow_Main("TENPO")        'Z_TENPO
+        ' The footer's divisor row is found by the group and store of the group's last detail line.
+        oAryData(0) = CInt(Mid(Me.txtTENPO_KEY.Text, 1, 3))   '集計数(企画店)
+        oAryData(1) = CInt(Mid(Me.txtTENPO_KEY.Text, 4, 5))        'Z_TENPO
 
         '**指定したKey値を主キーとして保持するデータを検索する
         Dim DROW As DataRow = gdtbTenpoTotal.Rows.Find(oAryData) '**検索処理
@@ -1223,8 +1223,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
             End If
         End If
 
-        oAryData(0) = mRow_Main("GRUP")   '集計数(企画店)
-        oAryData(1) = mRow_Main("TENPO")        'Z_TENPO
+        oAryData(0) = CInt(Mid(Me.txtTENPO_KEY.Text, 1, 3))   '集計数(企画店)
+        oAryData(1) = CInt(Mid(Me.txtTENPO_KEY.Text, 4, 5))        'Z_TENPO
 
 
         '**指定したKey値を主キーとして保持するデータを検索する
@@ -1249,8 +1249,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
             Me.txtTENPO_ZENNEN.Value = Format((CDec(Me.txtTENPO_URI_KIN.Text) / CDec(Me.txtTENPO_Z_URI_KIN.Text)) * 100, "###0.00") & "%"
         End If
         'P_KOUSEI
-        oAryData(0) = mRow_Main("GRUP")   '集計数(企画店)
-        oAryData(1) = mRow_Main("TENPO")        'Z_TENPO
+        oAryData(0) = CInt(Mid(Me.txtTENPO_KEY.Text, 1, 3))   '集計数(企画店)
+        oAryData(1) = CInt(Mid(Me.txtTENPO_KEY.Text, 4, 5))        'Z_TENPO
 
         '**指定したKey値を主キーとして保持するデータを検索する
         DROW = gdtbTenpoTotal.Rows.Find(oAryData) '**検索処理
@@ -1266,8 +1266,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
             End If
         End If
         '        S_KOUSEI
-        oAryData(0) = mRow_Main("GRUP")   '集計数(企画店)
-        oAryData(1) = mRow_Main("TENPO")        'Z_TENPO
+        oAryData(0) = CInt(Mid(Me.txtTENPO_KEY.Text, 1, 3))   '集計数(企画店)
+        oAryData(1) = CInt(Mid(Me.txtTENPO_KEY.Text, 4, 5))        'Z_TENPO
 
         '**指定したKey値を主キーとして保持するデータを検索する
         DROW = gdtbTenpoTotal.Rows.Find(oAryData) '**検索処理
@@ -1283,8 +1283,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
             End If
         End If
         '        URI_KOUSEI
-        oAryData(0) = mRow_Main("GRUP")   '集計数(企画店)
-        oAryData(1) = mRow_Main("TENPO")        'Z_TENPO
+        oAryData(0) = CInt(Mid(Me.txtTENPO_KEY.Text, 1, 3))   '集計数(企画店)
+        oAryData(1) = CInt(Mid(Me.txtTENPO_KEY.Text, 4, 5))        'Z_TENPO
 
         '**指定したKey値を主キーとして保持するデータを検索する
         DROW = gdtbTenpoTotal.Rows.Find(oAryData) '**検索処理

@@ -187,6 +187,7 @@ Namespace DataDynamics.ActiveReports
                         Document.Pages.Add(New Document.Page)
                         sngY = C_MARGIN
                         For Each secRepeat In lstHeader.FindAll(Function(h) h.RepeatOnPage AndAlso h IsNot sec)
+                            subBind(secRepeat)
                             subRender(secRepeat, sngY)
                             sngY += secRepeat.Height
                         Next
@@ -198,12 +199,9 @@ Namespace DataDynamics.ActiveReports
             Dim subEmit As Action(Of Section, Integer) =
                 Sub(sec, intGroup)
                     For Each ctl In sec.Controls
-                        If ctl.Summary Then
-                            ctl.Text = Format(If(decSum(intGroup).ContainsKey(ctl), decSum(intGroup)(ctl), 0D), "#,##0")
-                        ElseIf ctl.DataField <> "" Then
-                            ctl.Text = If(Fields(ctl.DataField).Value Is Nothing, "", CStr(Fields(ctl.DataField).Value))
-                        End If
+                        If ctl.Summary Then ctl.Text = Format(If(decSum(intGroup).ContainsKey(ctl), decSum(intGroup)(ctl), 0D), "#,##0")
                     Next
+                    subBind(sec)
                     sec.RaiseFormat()
                     subPlace(sec)
                 End Sub
@@ -247,6 +245,13 @@ Namespace DataDynamics.ActiveReports
                 subEmit(sec, 0)
             Next
             Document.subPages_Number()
+        End Sub
+
+        ''' <summary>Shows the current value of each bound field.</summary>
+        Private Sub subBind(ByVal sec As Section)
+            For Each ctl In sec.Controls
+                If ctl.DataField <> "" And Not ctl.Summary Then ctl.Text = If(Fields(ctl.DataField).Value Is Nothing, "", CStr(Fields(ctl.DataField).Value))
+            Next
         End Sub
 
         Private Function fncKey(ByVal sec As Section) As Object

@@ -110,10 +110,11 @@ Public Module TestHelper
 
     ''' <summary>Starts the program as Main does, with the given command line, and runs the steps.</summary>
     Public Sub RunProgram(ByVal strCommand As String, ByVal ParamArray steps() As ScriptStep)
-        Dim fldCommand As FieldInfo = GetType(mFrmSK3002).GetField("mstrCommand", BindingFlags.NonPublic Or BindingFlags.Instance)
         RunScript(Sub()
                       Dim frm As New mFrmSK3002
-                      AddHandler frm.Load, Sub() fldCommand.SetValue(frm, strCommand)
+                      ' Load has read the (empty) command line of the test host; the argument is
+                      ' put where Load leaves it.
+                      AddHandler frm.Load, Sub() gudtCommandData(1).mstrConnand = strCommand
                       Application.Run(frm)
                   End Sub, steps)
     End Sub
@@ -123,27 +124,38 @@ Public Module TestHelper
         Dim th As New Thread(Sub()
                                  Dim intNext As Integer = 0
                                  Dim intRunning As Integer = 0
-                                 Dim tmr As New Windows.Forms.Timer With {.Interval = 100}
-                                 AddHandler tmr.Tick, Sub()
-                                                          If intNext >= steps.Length Then tmr.Stop() : Return
-                                                          Dim s As ScriptStep = steps(intNext)
-                                                          If intRunning > 0 AndAlso Not s.WhileBusy Then Return
-                                                          intNext += 1
-                                                          intRunning += 1
-                                                          Dim blnDone As Boolean = True
-                                                          Try
-                                                              blnDone = s.Body()
-                                                          Catch ex As Exception
-                                                              If objError Is Nothing Then objError = ex
-                                                              tmr.Stop()
-                                                              For Each frm As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
-                                                                  frm.Close()
-                                                              Next
-                                                          Finally
-                                                              intRunning -= 1
-                                                          End Try
-                                                          If Not blnDone Then intNext -= 1
-                                                      End Sub
+                                 Dim lstTimer As New List(Of Windows.Forms.Timer)
+                                 Dim subTick As EventHandler = Nothing
+                                 ' Mono does not tick a timer again while its Tick waits in a dialog,
+                                 ' so each tick hands on to a new timer.
+                                 Dim subStart As Action = Sub()
+                                                              Dim tmrNew As New Windows.Forms.Timer With {.Interval = 100}
+                                                              AddHandler tmrNew.Tick, subTick
+                                                              lstTimer.Add(tmrNew)
+                                                              tmrNew.Start()
+                                                          End Sub
+                                 subTick = Sub(sender, e)
+                                               CType(sender, Windows.Forms.Timer).Stop()
+                                               If intNext >= steps.Length Then Return
+                                               subStart()
+                                               Dim s As ScriptStep = steps(intNext)
+                                               If intRunning > 0 AndAlso Not s.WhileBusy Then Return
+                                               intNext += 1
+                                               intRunning += 1
+                                               Dim blnDone As Boolean = True
+                                               Try
+                                                   blnDone = s.Body()
+                                               Catch ex As Exception
+                                                   If objError Is Nothing Then objError = ex
+                                                   intNext = steps.Length
+                                                   For Each frm As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
+                                                       frm.Close()
+                                                   Next
+                                               Finally
+                                                   intRunning -= 1
+                                               End Try
+                                               If Not blnDone Then intNext -= 1
+                                           End Sub
                                  Dim onError As Threading.ThreadExceptionEventHandler =
                                      Sub(sender, e)
                                          If objError Is Nothing Then objError = e.Exception
@@ -152,13 +164,14 @@ Public Module TestHelper
                                          Next
                                      End Sub
                                  AddHandler Application.ThreadException, onError
-                                 tmr.Start()
+                                 subStart()
                                  Try
                                      start()
                                  Catch ex As Exception
                                      If objError Is Nothing Then objError = ex
                                  End Try
-                                 tmr.Stop()
+                                 intNext = steps.Length
+                                 lstTimer.ForEach(Sub(t) t.Dispose())
                                  RemoveHandler Application.ThreadException, onError
                              End Sub)
         th.SetApartmentState(ApartmentState.STA)
