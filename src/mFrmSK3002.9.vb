@@ -4,6 +4,24 @@ Option Explicit On
 Partial Public Class mFrmSK3002
     Inherits System.Windows.Forms.Form
 
+    Private mblnShown As Boolean
+
+    ''' <summary>
+    ''' Under Mono a disabled form ignores Close; this host form is disabled by design, so it is
+    ''' enabled when Load asks it to close (later, the print-range screen enables it).
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg = &H10 And Not mblnShown Then Enabled = True    'WM_CLOSE
+        MyBase.WndProc(m)
+    End Sub
+
+    ''' <summary>Mono raises Shown even when Load has closed the form; then nothing is shown.</summary>
+    Protected Overrides Sub OnShown(ByVal e As EventArgs)
+        If IsDisposed Then Return
+        mblnShown = True
+        MyBase.OnShown(e)
+    End Sub
+
     ''' <summary>
     ''' Markdown work table, keyed by group, store and maker.
     ''' </summary>

@@ -341,6 +341,8 @@ Partial Public Class mFrmSK3002
         mstrCommand = Command()
 
         Call subXml_画面定義_Read()
+        ' A broken screen definition has closed the form.
+        If IsDisposed Then Exit Sub
 
         ''共通関数でクラス使用前に必ず設定を行う
         gobjSystm.subシステム_Clear_All()

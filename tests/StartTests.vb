@@ -26,4 +26,31 @@ Public Class StartTests
         Assert.Contains("<XmlCSV_WRITE_PATHLast>/tmp/last</XmlCSV_WRITE_PATHLast>", strSetting)
     End Sub
 
+    <Fact>
+    Public Sub APresentScreenDefinitionIsReadBack()
+        TestHelper.Prepare()
+        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), Act(Sub() PressKey(gFrmプリント範囲, 1)))
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
+        Dim strScreen As String = File.ReadAllText(ScreenFile, sjis).Replace("ﾌﾞﾗﾝﾄﾞ別売上比較ﾗﾝｷﾝｸﾞ   ", "試験用の表題")
+        TestHelper.Prepare()
+        File.WriteAllText(ScreenFile, strScreen, sjis)
+        Dim strTitle As String = Nothing
+        RunProgram("3",
+            WaitFor(Function() gFrmプリント範囲.Visible),
+            Act(Sub()
+                    strTitle = gFrmプリント範囲.CntHP.mcntHP_NAME(0)
+                    PressKey(gFrmプリント範囲, 1)
+                End Sub))
+        Assert.Equal("試験用の表題", strTitle)
+    End Sub
+
+    <Fact>
+    Public Sub ABrokenScreenDefinitionShowsMessage90AndEnds()
+        TestHelper.Prepare()
+        File.WriteAllText(ScreenFile, "<XmlData><Xml名称>")
+        RunProgram("3", CloseMessage())
+        Assert.Equal({"画面定義ファイルが読めません。"}, Messages)
+        Assert.Null(gFrmプリント範囲)
+    End Sub
+
 End Class
