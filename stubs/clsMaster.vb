@@ -45,17 +45,6 @@ Namespace clsMaster
                 Return If(objValue Is Nothing OrElse IsDBNull(objValue), "", CStr(objValue))
             End Using
         End Function
-
-        ''' <summary>Every store, in code order: (code, name).</summary>
-        Public Function fnc店舗一覧_get() As List(Of KeyValuePair(Of Integer, String))
-            Dim lstTenpo As New List(Of KeyValuePair(Of Integer, String))
-            Using cmd = fncCommand("SELECT CD, NM FROM TENPO_MST ORDER BY CD"), rdr = cmd.ExecuteReader()
-                While rdr.Read()
-                    lstTenpo.Add(New KeyValuePair(Of Integer, String)(CInt(rdr(0)), CStr(rdr(1))))
-                End While
-            End Using
-            Return lstTenpo
-        End Function
     End Class
 
     Public Structure udtMAKER
