@@ -25,6 +25,7 @@ Public Class mFrmRptPrint
         Select Case gintPrintType
             Case 1
                 mViewer.Document = rpt.Document
+                ActiveControl = mViewer
             Case 2
                 rpt.Document.Print(gstrPrinterNm)
                 BeginInvoke(New MethodInvoker(AddressOf Close))
@@ -33,6 +34,7 @@ Public Class mFrmRptPrint
                 objPdf.Export(rpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
                 Text = gobjCommDB.mstrCSV_Write_File_Name
                 mViewer.Document = rpt.Document
+                ActiveControl = mViewer
         End Select
     End Sub
 

@@ -311,7 +311,9 @@ Namespace DataDynamics.ActiveReports.Document
     Public Class Page
         Public ReadOnly Items As New List(Of PageItem)
 
-        Public Sub Draw(ByVal g As Graphics, ByVal sngScale As Single)
+        ''' <summary>Draws the page at sngScale device units to a hundredth of an inch, its fonts at
+        ''' sngFontScale times their size in points.</summary>
+        Public Sub Draw(ByVal g As Graphics, ByVal sngScale As Single, ByVal sngFontScale As Single)
             For Each item In Items
                 Dim rect As New RectangleF(item.Bounds.X * sngScale, item.Bounds.Y * sngScale, item.Bounds.Width * sngScale, item.Bounds.Height * sngScale)
                 Select Case item.Kind
@@ -320,7 +322,7 @@ Namespace DataDynamics.ActiveReports.Document
                     Case "Line"
                         g.DrawLine(Pens.Black, rect.Left, rect.Top, rect.Right, rect.Bottom)
                     Case Else
-                        Using fnt As New Font("IPAGothic", item.FontSize * sngScale * 100 / 72, If(item.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel), _
+                        Using fnt As New Font("IPAGothic", item.FontSize * sngFontScale, If(item.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Point), _
                               fmt As New StringFormat With {.Alignment = item.Align, .LineAlignment = StringAlignment.Center, .FormatFlags = StringFormatFlags.NoWrap}
                             g.DrawString(item.Text, fnt, Brushes.Black, rect, fmt)
                         End Using
@@ -346,11 +348,17 @@ Namespace DataDynamics.ActiveReports.Document
         Public Sub Print(ByVal strPrinterName As String)
             Using doc As New PrintDocument
                 If strPrinterName <> "" Then doc.PrinterSettings.PrinterName = strPrinterName
-                doc.DefaultPageSettings.Landscape = True
+                doc.DefaultPageSettings.PaperSize = New PaperSize("Report", CInt(PageSize.Width), CInt(PageSize.Height))
                 doc.DocumentName = "SK3002"
                 Dim intPage As Integer = 0
                 AddHandler doc.PrintPage, Sub(s, e)
-                                              Pages(intPage).Draw(e.Graphics, 1)
+                                              ' Each page goes to the printer as a picture at 200 dots an inch.
+                                              Using bmp As New Bitmap(CInt(PageSize.Width * 2), CInt(PageSize.Height * 2)), g As Graphics = Graphics.FromImage(bmp)
+                                                  g.Clear(Color.White)
+                                                  Pages(intPage).Draw(g, 2, 200 / g.DpiY)
+                                                  e.Graphics.PageUnit = GraphicsUnit.Display
+                                                  e.Graphics.DrawImage(bmp, New RectangleF(0, 0, PageSize.Width, PageSize.Height))
+                                              End Using
                                               intPage += 1
                                               e.HasMorePages = intPage < Pages.Count
                                           End Sub
@@ -454,10 +462,10 @@ Namespace DataDynamics.ActiveReports.Viewer
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
             MyBase.OnPaint(e)
             If mdoc Is Nothing OrElse mdoc.Pages.Count = 0 Then Return
-            Dim sngScale As Single = Math.Min((ClientSize.Width - 20) / mdoc.PageSize.Width, (ClientSize.Height - 20) / mdoc.PageSize.Height)
+            Dim sngScale As Single = Math.Min((ClientSize.Width - 20) / mdoc.PageSize.Width, (ClientSize.Height - 30) / mdoc.PageSize.Height)
             e.Graphics.TranslateTransform(10, 10)
             e.Graphics.FillRectangle(Brushes.White, 0, 0, mdoc.PageSize.Width * sngScale, mdoc.PageSize.Height * sngScale)
-            mdoc.Pages(intPage).Draw(e.Graphics, sngScale)
+            mdoc.Pages(intPage).Draw(e.Graphics, sngScale, sngScale * 100 / e.Graphics.DpiY)
             e.Graphics.ResetTransform()
             e.Graphics.DrawString((intPage + 1) & " / " & mdoc.Pages.Count, Font, Brushes.White, 12, ClientSize.Height - 18)
         End Sub
