@@ -16,6 +16,7 @@ Public Class mFrmRptPrint
         StartPosition = FormStartPosition.CenterScreen
         KeyPreview = True
         Controls.Add(mViewer)
+        ActiveControl = mViewer
     End Sub
 
     Private Sub mFrmRptPrint_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -25,7 +26,6 @@ Public Class mFrmRptPrint
         Select Case gintPrintType
             Case 1
                 mViewer.Document = rpt.Document
-                ActiveControl = mViewer
             Case 2
                 rpt.Document.Print(gstrPrinterNm)
                 BeginInvoke(New MethodInvoker(AddressOf Close))
@@ -34,7 +34,6 @@ Public Class mFrmRptPrint
                 objPdf.Export(rpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
                 Text = gobjCommDB.mstrCSV_Write_File_Name
                 mViewer.Document = rpt.Document
-                ActiveControl = mViewer
         End Select
     End Sub
 
