@@ -1193,8 +1193,9 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
     ''' <summary>
     ''' Recomputes the ratio boxes of the store footer from the footer amounts, which the layout
     ''' fills. The divisor row comes from gdtbTenpoTotal, keyed on the group's last detail line
-    ''' (FetchData has already read the next group's row when the footer is formatted). Each amount box is read back with CDec on its Text, so it must hold text that
-    ''' converts to a number; empty text throws.
+    ''' (FetchData has already read the next group's row when the footer is formatted). Each
+    ''' amount box is read back with CDec on its Text, so it must hold text that converts to a
+    ''' number; empty text throws.
     ''' </summary>
     Private Sub GrpFTENPO_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GrpFTENPO.Format
         '当年
