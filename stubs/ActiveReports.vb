@@ -10,7 +10,6 @@ Imports System.Xml
 Namespace DataDynamics.ActiveReports
 
     Public Class ARControl
-        Public Name As String = ""
         Public Bounds As RectangleF
         Public Visible As Boolean = True
         ''' <summary>The field shown, or for a sum the field added up over the group.</summary>
@@ -88,14 +87,13 @@ Namespace DataDynamics.ActiveReports
     End Class
 
     Public Class Field
-        Public Name As String
         Public Value As Object
     End Class
 
     Public Class FieldCollection
         Private ReadOnly mdicField As New Dictionary(Of String, Field)
         Public Sub Add(ByVal strName As String)
-            mdicField(strName) = New Field With {.Name = strName}
+            mdicField(strName) = New Field
         End Sub
         Default Public ReadOnly Property Item(ByVal strName As String) As Field
             Get
@@ -147,7 +145,6 @@ Namespace DataDynamics.ActiveReports
                 sec.NewPageBefore = xSection.GetAttribute("NewPage") = "Before"
                 For Each xControl As XmlElement In xSection.SelectNodes("Control")
                     Dim ctl As ARControl = CType(Activator.CreateInstance(Type.GetType("DataDynamics.ActiveReports." & xControl.GetAttribute("Type"))), ARControl)
-                    ctl.Name = xControl.GetAttribute("Name")
                     ctl.Bounds = New RectangleF(fncNumber(xControl, "Left", 0), fncNumber(xControl, "Top", 0), fncNumber(xControl, "Width", 0), fncNumber(xControl, "Height", 0))
                     ctl.Text = xControl.GetAttribute("Text")
                     ctl.DataField = xControl.GetAttribute("DataField")
