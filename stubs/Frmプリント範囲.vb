@@ -94,7 +94,7 @@ Namespace Frmプリント範囲
         End Sub
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-            If gobjCommDB IsNot Nothing Then glngIni担当者 = CLng(Val(gobjCommDB.Xml初期設定.Xml担当者))
+            glngIni担当者 = CLng(Val(gobjCommDB.Xml初期設定.Xml担当者))
             If Not mblnLaidOut Then
                 mblnLaidOut = True
                 subLayout()

@@ -99,13 +99,13 @@ Namespace Frm集計明細
             Using cmd As New SqliteCommand("", gcnnMate)
                 Dim strWhere As String = ""
                 For Each kv In mstrColumn
-                    If Not gPara基本(kv.Key).blnWhereFlag AndAlso fncFreeList(kv.Key) Is Nothing Then Continue For
+                    Dim intList() As Integer = fncFreeList(kv.Key)
+                    If Not gPara基本(kv.Key).blnWhereFlag AndAlso intList Is Nothing Then Continue For
                     If kv.Key = 26 Then
                         strWhere &= " AND U.HINBAN BETWEEN @F26 AND @T26"
                         cmd.Parameters.AddWithValue("@F26", gstrHINBANFrom)
                         cmd.Parameters.AddWithValue("@T26", gstrHINBANTo)
-                    ElseIf Not fncFreeList(kv.Key) Is Nothing Then
-                        Dim intList() As Integer = fncFreeList(kv.Key)
+                    ElseIf intList IsNot Nothing Then
                         Dim strIn As New List(Of String) From {"NULL"}
                         For i As Integer = 0 To intList.Length - 1
                             strIn.Add("@L" & kv.Key & "_" & i)
