@@ -65,10 +65,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
 
     Dim mbln1LinePrint As Boolean                   '//
 
-    ''' <summary>
-    ''' Row stored by FetchData. GrpFTENPO_Format also uses its GRUP and TENPO to find the footer's
-    ''' divisor row.
-    ''' </summary>
+    ''' <summary>Row stored by FetchData.</summary>
     Dim mRow_Main As DataRow                        '//データ行
     '*******************************************************************************
     '　　機能：　INIT

@@ -282,7 +282,15 @@ Namespace DataDynamics.ActiveReports
                 If TypeOf ctl Is Line Then
                     pg.Items.Add(New Document.PageItem With {.Kind = "Line", .Bounds = rect, .Color = Color.Black})
                 ElseIf ctl.Text <> "" Then
-                    pg.Items.Add(New Document.PageItem With {.Kind = "Text", .Bounds = rect, .Text = ctl.Text, .FontSize = ctl.FontSize, .Bold = ctl.Bold, .Align = ctl.Align, .Color = Color.Black})
+                    ' A text wider than its box, in a box that holds a line for each of its parts, is
+                    ' broken at its spaces.
+                    Dim sngLine As Single = ctl.FontSize * 100 / 72
+                    Dim strLines() As String = ctl.Text.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                    If DataDynamics.ActiveReports.Document.PageItem.fncEms(ctl.Text) * sngLine <= rect.Width OrElse rect.Height < strLines.Length * sngLine Then strLines = {ctl.Text}
+                    For j As Integer = 0 To strLines.Length - 1
+                        Dim rectLine As New RectangleF(rect.X, rect.Y + j * rect.Height / strLines.Length, rect.Width, rect.Height / strLines.Length)
+                        pg.Items.Add(New Document.PageItem With {.Kind = "Text", .Bounds = rectLine, .Text = strLines(j), .FontSize = ctl.FontSize, .Bold = ctl.Bold, .Align = ctl.Align, .Color = Color.Black})
+                    Next
                 End If
             Next
         End Sub
@@ -302,6 +310,11 @@ Namespace DataDynamics.ActiveReports.Document
         Public Bold As Boolean
         Public Align As StringAlignment
         Public Color As Color
+
+        ''' <summary>The width of a text in ems: ASCII and half-width kana take half an em, the rest one.</summary>
+        Friend Shared Function fncEms(ByVal strText As String) As Single
+            Return strText.Sum(Function(c) If(AscW(c) < 128 OrElse (AscW(c) >= &HFF61 AndAlso AscW(c) <= &HFF9F), 0.5F, 1.0F))
+        End Function
     End Class
 
     ''' <summary>A page in hundredths of an inch.</summary>
@@ -368,7 +381,11 @@ End Namespace
 
 Namespace DataDynamics.ActiveReports.Export.Pdf
 
-    ''' <summary>Writes each page's text and lines to a plain PDF file (Japanese text in a CID font).</summary>
+    ''' <summary>
+    ''' Writes each page's text and lines to a plain PDF file (Japanese text in a CID font). ASCII
+    ''' (CIDs 1 to 97 through UniJIS-UCS2-H) and half-width kana (CIDs 327 to 389) are half as wide as
+    ''' the other characters, both where the texts are placed and in the widths the font declares.
+    ''' </summary>
     Public Class PdfExport
         Public Sub Export(ByVal doc As Document.Document, ByVal strFile As String)
             Dim lstObject As New List(Of String)
@@ -385,7 +402,7 @@ Namespace DataDynamics.ActiveReports.Export.Pdf
                             sb.AppendFormat("{0} {1} m {2} {3} l S" & vbLf, fnc(x), fnc(y), fnc(item.Bounds.Right * 0.72F), fnc(sngH - item.Bounds.Bottom * 0.72F))
                         Case "Text"
                             Dim sngSize As Single = item.FontSize
-                            Dim sngWidth As Single = item.Text.Sum(Function(c) If(AscW(c) < 128, 0.5F, 1.0F)) * sngSize
+                            Dim sngWidth As Single = Document.PageItem.fncEms(item.Text) * sngSize
                             If item.Align = StringAlignment.Far Then x = item.Bounds.Right * 0.72F - sngWidth
                             If item.Align = StringAlignment.Center Then x += (item.Bounds.Width * 0.72F - sngWidth) / 2
                             Dim strHex As String = String.Concat(item.Text.Select(Function(c) AscW(c).ToString("X4")))
@@ -399,7 +416,7 @@ Namespace DataDynamics.ActiveReports.Export.Pdf
             Next
             lstObject.InsertRange(0, {"<< /Type /Catalog /Pages 2 0 R >>",
                 "<< /Type /Pages /Kids [" & String.Join(" ", lstPageRef) & "] /Count " & doc.Pages.Count & " >>",
-                "<< /Type /Font /Subtype /Type0 /BaseFont /HeiseiKakuGo-W5 /Encoding /UniJIS-UCS2-H /DescendantFonts [<< /Type /Font /Subtype /CIDFontType0 /BaseFont /HeiseiKakuGo-W5 /CIDSystemInfo << /Registry (Adobe) /Ordering (Japan1) /Supplement 2 >> /DW 1000 >>] >>"})
+                "<< /Type /Font /Subtype /Type0 /BaseFont /HeiseiKakuGo-W5 /Encoding /UniJIS-UCS2-H /DescendantFonts [<< /Type /Font /Subtype /CIDFontType0 /BaseFont /HeiseiKakuGo-W5 /CIDSystemInfo << /Registry (Adobe) /Ordering (Japan1) /Supplement 2 >> /DW 1000 /W [1 97 500 327 389 500] >>] >>"})
             Dim sbPdf As New Text.StringBuilder("%PDF-1.4" & vbLf)
             Dim lstOffset As New List(Of Integer)
             For i As Integer = 0 To lstObject.Count - 1

@@ -128,9 +128,11 @@ Namespace Frmプリント範囲
                     Continue For
                 End If
                 Dim intWidth As Integer = Math.Max(40, udt.mintNnsMaxByte * 9 + 8)
-                subBox_Add(mtxtFrom(i), 2 * i - 1, udt.mintPosX + 130, udt.mintPosY, intWidth, If(i = 16, udt.mstrInitFrom, CStr(udt.mlngInitFrom)))
+                ' 基準日付 (item 3) starts with the system date written yyyy/MM/dd.
+                Dim strSysdate As String = Format(gobjCommDB.mintSYSDATE, "0000/00/00")
+                subBox_Add(mtxtFrom(i), 2 * i - 1, udt.mintPosX + 130, udt.mintPosY, intWidth, If(i = 3, strSysdate, If(i = 16, udt.mstrInitFrom, CStr(udt.mlngInitFrom))))
                 Controls.Add(New Label With {.Text = "～", .AutoSize = True, .Location = New Point(udt.mintPosX + 134 + intWidth, udt.mintPosY + 3)})
-                subBox_Add(mtxtTo(i), 2 * i, udt.mintPosX + 156 + intWidth, udt.mintPosY, intWidth, If(i = 16, udt.mstrInitTo, CStr(udt.mlngInitTo)))
+                subBox_Add(mtxtTo(i), 2 * i, udt.mintPosX + 156 + intWidth, udt.mintPosY, intWidth, If(i = 3, strSysdate, If(i = 16, udt.mstrInitTo, CStr(udt.mlngInitTo))))
             Next
             subGroup_Add(New GroupBox, gudtチェックボックス項目Data(1), {chk1_1, chk1_2, chk1_3, chk1_4, chk1_5, chk1_6}, Sub(n) RaiseEvent Frmプリント範囲_Chk1Chg(n))
             subGroup_Add(New GroupBox, gudtチェックボックス項目Data(2), {chk2_1, chk2_2, chk2_3, chk2_4, chk2_5, chk2_6}, Sub(n) RaiseEvent Frmプリント範囲_Chk2chg(n))
@@ -200,7 +202,10 @@ Namespace Frmプリント範囲
             Next
         End Sub
 
-        ''' <summary>Sets mblnERR_On when a shown range lies outside InitFrom..InitTo or runs backwards.</summary>
+        ''' <summary>
+        ''' Sets mblnERR_On when a shown range lies outside InitFrom..InitTo or runs backwards, or when
+        ''' 基準日付 (item 3) holds a text that is not a date written yyyy/MM/dd.
+        ''' </summary>
         Private Sub subRange_Check()
             mblnERR_On = False
             For i As Integer = 1 To 20
@@ -208,6 +213,12 @@ Namespace Frmプリント範囲
                 With gudt項目Data(i)
                     If i = 16 Then
                         If String.CompareOrdinal(mtxtFrom(i).Text, mtxtTo(i).Text) > 0 Then mblnERR_On = True
+                        Continue For
+                    End If
+                    Dim datDate As Date
+                    If i = 3 AndAlso Not (Date.TryParseExact(mtxtFrom(i).Text, "yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, datDate) _
+                        AndAlso Date.TryParseExact(mtxtTo(i).Text, "yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, datDate)) Then
+                        mblnERR_On = True
                         Continue For
                     End If
                     Dim lngFrom, lngTo As Long

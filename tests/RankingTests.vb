@@ -99,7 +99,7 @@ Public Class RankingTests
     <InlineData("4", "2027/02/21", "1,新宿店,1,ブランドA,0,", 0)>
     Public Sub RangesFollowTheClosingDayAndTheFiscalYear(ByVal strMode As String, ByVal strDate As String, ByVal strFirst As String, ByVal decSales As Decimal)
         TestHelper.Prepare(SampleData.Rows & "UPDATE SYSTEM_MST SET SIME = 20;")
-        Dim strLines() As String = RunCsv(strMode, strDate, "1")
+        Dim strLines() As String = RunCsv(strMode, strDate, "1", strDate)
         Assert.StartsWith(strFirst, strLines(2))
         Assert.Equal(decSales, CDec(strLines(2).Split(","c)(15)))
     End Sub
@@ -122,10 +122,13 @@ Public Class RankingTests
         Assert.Equal("印刷条件に誤りがあります。", strMessage)
     End Sub
 
-    <Fact>
-    Public Sub DateAfterItsToDateGivesMessage17AndNoFile()
+    ''' <summary>A date after its To date, and a 基準日付 that is no date written yyyy/MM/dd.</summary>
+    <Theory>
+    <InlineData("6", "2026/12/15", "2026/12/01")>
+    <InlineData("3", "2026/13/45", Nothing)>
+    Public Sub WrongDatesGiveMessage17AndNoFile(ByVal strMode As String, ByVal strDate As String, ByVal strDateTo As String)
         TestHelper.Prepare(SampleData.Rows)
-        Assert.Null(RunCsv("6", "2026/12/15", "2", "2026/12/01"))
+        Assert.Null(RunCsv(strMode, strDate, "2", strDateTo))
         Assert.Equal("印刷条件に誤りがあります。", strMessage)
     End Sub
 

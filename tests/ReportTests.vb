@@ -44,7 +44,7 @@ Public Class ReportTests
                    Act(Sub() PressKey(gFrmプリント範囲, 1)))
         Assert.Equal(4, lstPages.Count)
         Dim lstLines As List(Of String) = PageLines(lstPages(0))
-        Assert.Contains("店舗コード:|自由選択|期間指定      月　次", lstLines)
+        Assert.Contains("店舗コード:|自由選択|期間指定      月　次|Ver 1.0.0", lstLines)
         Assert.Contains("シーズン:|0|～|9", lstLines)
         Assert.Contains("店舗：|1|新宿店", lstLines)
         Assert.Contains("1|ブランドB|2,000|0|0.00%|2,000|100.00%|500|150.00%|3,000|58.82%|0|0.00%|3,000|900|45.45%|30.00%|0.00", lstLines)
@@ -53,6 +53,23 @@ Public Class ReportTests
         Assert.Contains(lstLines, Function(l) l.StartsWith("ﾌﾞﾗﾝﾄﾞ別売上比較ﾗﾝｷﾝｸﾞ（月次）"))
         Assert.Contains("事業部：|10|東京事業部", PageLines(lstPages(2)))
         Assert.Contains("10|東京事業部|[事業部計]|7,600|5,600|100.00%|2,000|100.00%|2,100|159.21%|6,100|100.00%|6,000|100.00%|12,100|3,120|100.00%|25.79%|41.95", PageLines(lstPages(2)))
+    End Sub
+
+    ''' <summary>F6 prints to the default printer: the PDF printer that .ci/run sets up writes each job to $HOME/PDF.</summary>
+    <Fact>
+    Public Sub F6PrintsEveryPageOfTheReport()
+        TestHelper.Prepare(SampleData.Rows)
+        Dim strDir As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim datStart As Date = Date.UtcNow.AddSeconds(-1)
+        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), EnterAndPress(6), Act(Sub() PressKey(gFrmプリント範囲, 1)))
+        Dim strPdf As String = ""
+        For i As Integer = 1 To 120
+            Dim strFile As String = If(Directory.Exists(strDir), Directory.GetFiles(strDir, "*.pdf").FirstOrDefault(Function(f) File.GetLastWriteTimeUtc(f) >= datStart), Nothing)
+            If strFile IsNot Nothing Then strPdf = File.ReadAllText(strFile, Text.Encoding.GetEncoding("ISO-8859-1"))
+            If strPdf.TrimEnd().EndsWith("%%EOF") Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Equal(4, Regex.Matches(strPdf, "/Type\s*/Page[^s]").Count)
     End Sub
 
     <Fact>

@@ -27,7 +27,7 @@ Public Class ScreenTests
                 End Sub))
         Assert.Equal({True, False, True, True, True, False}, blnChecked)
         Assert.Equal({False, True, True, True, True, False, False}, blnShown)
-        Assert.Equal({"99999999", "999", "月　次", "事業部合計", "F8" & vbCrLf & "ＣＳＶ"}, strTexts)
+        Assert.Equal({Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "999", "月　次", "事業部合計", "F8" & vbCrLf & "ＣＳＶ"}, strTexts)
     End Sub
 
     <Fact>
