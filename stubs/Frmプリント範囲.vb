@@ -112,6 +112,8 @@ Namespace Frmプリント範囲
         End Sub
 
         Private Sub subLayout()
+            ' 基準日付 (item 3) starts with the system date written yyyy/MM/dd.
+            Dim strSysdate As String = Format(gobjCommDB.mintSYSDATE, "0000/00/00")
             For i As Integer = 1 To 20
                 Dim udt As udt項目Data = gudt項目Data(i)
                 If udt.mintFlag = 0 Then Continue For
@@ -128,8 +130,6 @@ Namespace Frmプリント範囲
                     Continue For
                 End If
                 Dim intWidth As Integer = Math.Max(40, udt.mintNnsMaxByte * 9 + 8)
-                ' 基準日付 (item 3) starts with the system date written yyyy/MM/dd.
-                Dim strSysdate As String = Format(gobjCommDB.mintSYSDATE, "0000/00/00")
                 subBox_Add(mtxtFrom(i), 2 * i - 1, udt.mintPosX + 130, udt.mintPosY, intWidth, If(i = 3, strSysdate, If(i = 16, udt.mstrInitFrom, CStr(udt.mlngInitFrom))))
                 Controls.Add(New Label With {.Text = "～", .AutoSize = True, .Location = New Point(udt.mintPosX + 134 + intWidth, udt.mintPosY + 3)})
                 subBox_Add(mtxtTo(i), 2 * i, udt.mintPosX + 156 + intWidth, udt.mintPosY, intWidth, If(i = 3, strSysdate, If(i = 16, udt.mstrInitTo, CStr(udt.mlngInitTo))))
@@ -215,9 +215,7 @@ Namespace Frmプリント範囲
                         If String.CompareOrdinal(mtxtFrom(i).Text, mtxtTo(i).Text) > 0 Then mblnERR_On = True
                         Continue For
                     End If
-                    Dim datDate As Date
-                    If i = 3 AndAlso Not (Date.TryParseExact(mtxtFrom(i).Text, "yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, datDate) _
-                        AndAlso Date.TryParseExact(mtxtTo(i).Text, "yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, datDate)) Then
+                    If i = 3 AndAlso Not {mtxtFrom(i).Text, mtxtTo(i).Text}.All(Function(s) Date.TryParseExact(s, "yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, Nothing)) Then
                         mblnERR_On = True
                         Continue For
                     End If
