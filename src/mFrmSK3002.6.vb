@@ -58,6 +58,7 @@ Partial Public Class mFrmSK3002
                 ' after the dialog closes.
                 Dim FrmSetting As New FrmSK3002_設定
                 FrmSetting.ShowDialog()
+                FrmSetting.Dispose()
                 FrmSetting = Nothing
 
                 With gFrmプリント範囲

@@ -216,6 +216,9 @@ Partial Public Class mFrmSK3002
 
         gFrmMs_Get = Nothing
         gFrm集計明細 = Nothing
+        ' Disposed now, while its controls are alive, so the message boxes it owns let go of it here
+        ' and not later in the finalizer.
+        gFrmプリント範囲.Dispose()
         gFrmプリント範囲 = Nothing
 
 
