@@ -126,6 +126,8 @@ Namespace DataDynamics.ActiveReports
         Private msngPageHeight As Single = 827
         Private msngPageWidth As Single = 1169
         Private Const C_MARGIN As Single = 30
+        ''' <summary>The width of the sections, which their back colors fill.</summary>
+        Private msngPrintWidth As Single
 
         ''' <summary>Reads the layout embedded in the assembly of objType under strName.</summary>
         Public Sub LoadLayout(ByVal objType As Type, ByVal strName As String)
@@ -135,6 +137,7 @@ Namespace DataDynamics.ActiveReports
             End Using
             msngPageWidth = fncNumber(xml.DocumentElement, "PageWidth", msngPageWidth)
             msngPageHeight = fncNumber(xml.DocumentElement, "PageHeight", msngPageHeight)
+            msngPrintWidth = fncNumber(xml.DocumentElement, "PrintWidth", msngPageWidth - 2 * C_MARGIN)
             For Each xSection As XmlElement In xml.DocumentElement.SelectNodes("Section")
                 Dim sec As Section = CType(Activator.CreateInstance(Type.GetType("DataDynamics.ActiveReports." & xSection.GetAttribute("Type"))), Section)
                 sec.Name = xSection.GetAttribute("Name")
@@ -274,7 +277,7 @@ Namespace DataDynamics.ActiveReports
         Private Sub subRender(ByVal sec As Section, ByVal sngTop As Single)
             Dim pg As Document.Page = Document.Pages(Document.Pages.Count - 1)
             If sec.BackColor <> Color.Empty Then
-                pg.Items.Add(New Document.PageItem With {.Kind = "Fill", .Bounds = New RectangleF(C_MARGIN, sngTop, msngPageWidth - 2 * C_MARGIN, sec.Height), .Color = sec.BackColor})
+                pg.Items.Add(New Document.PageItem With {.Kind = "Fill", .Bounds = New RectangleF(C_MARGIN, sngTop, msngPrintWidth, sec.Height), .Color = sec.BackColor})
             End If
             For Each ctl In sec.Controls
                 If Not ctl.Visible Then Continue For
@@ -382,7 +385,7 @@ End Namespace
 Namespace DataDynamics.ActiveReports.Export.Pdf
 
     ''' <summary>
-    ''' Writes each page's text and lines to a plain PDF file (Japanese text in a CID font). ASCII
+    ''' Writes each page's text, lines and fills to a plain PDF file (Japanese text in a CID font). ASCII
     ''' (CIDs 1 to 97 through UniJIS-UCS2-H) and half-width kana (CIDs 327 to 389) are half as wide as
     ''' the other characters, both where the texts are placed and in the widths the font declares.
     ''' </summary>
@@ -398,6 +401,8 @@ Namespace DataDynamics.ActiveReports.Export.Pdf
                 For Each item In doc.Pages(i).Items
                     Dim x As Single = item.Bounds.X * 0.72F, y As Single = sngH - item.Bounds.Y * 0.72F
                     Select Case item.Kind
+                        Case "Fill"
+                            sb.AppendFormat("{0} {1} {2} rg {3} {4} {5} {6} re f 0 g" & vbLf, fnc(item.Color.R / 255.0F), fnc(item.Color.G / 255.0F), fnc(item.Color.B / 255.0F), fnc(x), fnc(y - item.Bounds.Height * 0.72F), fnc(item.Bounds.Width * 0.72F), fnc(item.Bounds.Height * 0.72F))
                         Case "Line"
                             sb.AppendFormat("{0} {1} m {2} {3} l S" & vbLf, fnc(x), fnc(y), fnc(item.Bounds.Right * 0.72F), fnc(sngH - item.Bounds.Bottom * 0.72F))
                         Case "Text"
