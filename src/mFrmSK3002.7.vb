@@ -111,8 +111,7 @@ Partial Public Class mFrmSK3002
 				End If
 			End If
 
-			' The outer test admits only 1, so the inner test for 10 or 11 never passes.
-			If gudt項目Data(7).mintFlag = 1 Then
+			If gudt項目Data(7).mintFlag <> 0 Then
 				If gudt項目Data(7).mintFlag = 10 Or gudt項目Data(7).mintFlag = 11 Then
 					sub仕入先_範囲_To_集計()
 				Else
@@ -125,7 +124,7 @@ Partial Public Class mFrmSK3002
 				End If
 			End If
 
-			If gudt項目Data(8).mintFlag = 1 Then
+			If gudt項目Data(8).mintFlag <> 0 Then
 				If gudt項目Data(8).mintFlag = 10 Or gudt項目Data(8).mintFlag = 11 Then
 					subメーカー_範囲_To_集計()
 				Else

@@ -104,6 +104,29 @@ Public Class RankingTests
         Assert.Equal(decSales, CDec(strLines(2).Split(","c)(15)))
     End Sub
 
+    ''' <summary>With suppliers (here each brand's own code) or brands chosen by ticks (flag 10 in
+    ''' the screen definition), only the ticked A and B are ranked.</summary>
+    <Theory>
+    <InlineData("Xml仕入先")>
+    <InlineData("Xmlメーカー")>
+    Public Sub TickedSuppliersOrBrandsAloneAreRanked(ByVal strItem As String)
+        TestHelper.Prepare()
+        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), Act(Sub() PressKey(gFrmプリント範囲, 1)))
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
+        Dim strScreen As String = Text.RegularExpressions.Regex.Replace(File.ReadAllText(ScreenFile, sjis), "(<" & strItem & ">Dummy,[^,]*,)0000", "${1}0010")
+        TestHelper.Prepare(SampleData.Rows & "UPDATE URIAGE SET SIIRE = MAKER;")
+        File.WriteAllText(ScreenFile, strScreen, sjis)
+        Dim strLines() As String = RunCsv("3", "2026/12/15", "2", setup:=Sub()
+                                                                         Dim frm As Frmプリント範囲.mFrm選択 = gFrmプリント範囲.gFrmメーカー選択
+                                                                         If strItem = "Xml仕入先" Then frm = gFrmプリント範囲.gFrm仕入選択
+                                                                         frm.mudtSET(0).blnSEL = True
+                                                                         frm.mudtSET(1).blnSEL = True
+                                                                     End Sub)
+        Assert.StartsWith("1,新宿店,1,ブランドB,2000,", strLines(2))
+        Assert.StartsWith("1,新宿店,2,ブランドA,1200,", strLines(3))
+        Assert.DoesNotContain(strLines, Function(l) l.Contains("ブランドC") Or l.Contains("ブランドD"))
+    End Sub
+
     <Fact>
     Public Sub StoresWithoutSalesGiveMessage15AndNoFile()
         TestHelper.Prepare(SampleData.Rows)
