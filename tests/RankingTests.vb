@@ -110,15 +110,10 @@ Public Class RankingTests
     <InlineData("Xml仕入先")>
     <InlineData("Xmlメーカー")>
     Public Sub TickedSuppliersOrBrandsAloneAreRanked(ByVal strItem As String)
-        TestHelper.Prepare()
-        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), Act(Sub() PressKey(gFrmプリント範囲, 1)))
-        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
-        Dim strScreen As String = Text.RegularExpressions.Regex.Replace(File.ReadAllText(ScreenFile, sjis), "(<" & strItem & ">Dummy,[^,]*,)0000", "${1}0010")
-        TestHelper.Prepare(SampleData.Rows & "UPDATE URIAGE SET SIIRE = MAKER;")
-        File.WriteAllText(ScreenFile, strScreen, sjis)
+        PrepareWithScreen(Function(s) Text.RegularExpressions.Regex.Replace(s, "(<" & strItem & ">Dummy,[^,]*,)0000", "${1}0010"),
+                          SampleData.Rows & "UPDATE URIAGE SET SIIRE = MAKER;")
         Dim strLines() As String = RunCsv("3", "2026/12/15", "2", setup:=Sub()
-                                                                         Dim frm As Frmプリント範囲.mFrm選択 = gFrmプリント範囲.gFrmメーカー選択
-                                                                         If strItem = "Xml仕入先" Then frm = gFrmプリント範囲.gFrm仕入選択
+                                                                         Dim frm As Frmプリント範囲.mFrm選択 = If(strItem = "Xml仕入先", gFrmプリント範囲.gFrm仕入選択, gFrmプリント範囲.gFrmメーカー選択)
                                                                          frm.mudtSET(0).blnSEL = True
                                                                          frm.mudtSET(1).blnSEL = True
                                                                      End Sub)

@@ -28,12 +28,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub APresentScreenDefinitionIsReadBack()
-        TestHelper.Prepare()
-        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), Act(Sub() PressKey(gFrmプリント範囲, 1)))
-        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
-        Dim strScreen As String = File.ReadAllText(ScreenFile, sjis).Replace("ﾌﾞﾗﾝﾄﾞ別売上比較ﾗﾝｷﾝｸﾞ   ", "試験用の表題")
-        TestHelper.Prepare()
-        File.WriteAllText(ScreenFile, strScreen, sjis)
+        PrepareWithScreen(Function(s) s.Replace("ﾌﾞﾗﾝﾄﾞ別売上比較ﾗﾝｷﾝｸﾞ   ", "試験用の表題"))
         Dim strTitle As String = Nothing
         RunProgram("3",
             WaitFor(Function() gFrmプリント範囲.Visible),

@@ -66,6 +66,17 @@ Public Module TestHelper
         gudtラジオボックス項目Data = New Frmプリント範囲.udtボックス項目Data(2) {}
     End Sub
 
+    ''' <summary>Lets the program write its screen definition, then prepares as Prepare does and puts
+    ''' that definition back as fncEdit changes it.</summary>
+    Public Sub PrepareWithScreen(ByVal fncEdit As Func(Of String, String), Optional ByVal strRows As String = "")
+        Prepare()
+        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), Act(Sub() PressKey(gFrmプリント範囲, 1)))
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
+        Dim strScreen As String = fncEdit(File.ReadAllText(ScreenFile, sjis))
+        Prepare(strRows)
+        File.WriteAllText(ScreenFile, strScreen, sjis)
+    End Sub
+
     ''' <summary>One step of a script: done when Body returns True; a step marked WhileBusy may run
     ''' while an earlier step waits in a dialog.</summary>
     Public Class ScriptStep
