@@ -89,6 +89,8 @@ Public Class RankingTests
         Dim decExpected() As Decimal = New Dictionary(Of String, Decimal()) From {
             {"1", {2000, 100, 0}}, {"2", {2000, 500, 100}}, {"4", {3000, 2400, 2100}}, {"5", {5100, 3000, 4400}}, {"6", {3000, 500, 0}}}(strMode)
         Assert.Equal(decExpected, decThisYear)
+        ' This year's range in the date manager ends on the To date in period mode, else on the date.
+        Assert.Equal(CInt(Replace(If(strDateTo, strDate), "/", "")), gobj日付管理.mintEndDate)
     End Sub
 
     ''' <summary>With closing day 20 and the fiscal year from March, the month, quarter and year of a date.</summary>
