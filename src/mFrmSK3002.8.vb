@@ -245,7 +245,7 @@ Partial Public Class mFrmSK3002
             gobj日付管理.mint締日 = gint締日
 
             gobj日付管理.mintStartDate = Replace(.txt日付From.Text, "/", "")
-            gobj日付管理.mintEndDate = Replace(IIf(gintRbnFlag2 = 6, .txt日付To.Text, .txt日付From.Text), "/", "")
+            gobj日付管理.mintEndDate = Replace(If(gintRbnFlag2 = 6, .txt日付To.Text, .txt日付From.Text), "/", "")
 
             gobj日付管理.Fnc日付範囲取得()
             gobj日付管理.Fnc年月範囲取得()
