@@ -1510,7 +1510,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = C_得意先) Or (.gudt項目Data(j).mintFlag = C_得意先) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
@@ -1608,7 +1608,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = C_得意先) Or (.gudt項目Data(j).mintFlag = C_得意先) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
@@ -1636,7 +1636,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = C_得意先) Or (.gudt項目Data(j).mintFlag = C_得意先) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
@@ -1662,7 +1662,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = C_得意先) Or (.gudt項目Data(j).mintFlag = C_得意先) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
@@ -1860,7 +1860,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = C_得意先) Or (.gudt項目Data(j).mintFlag = C_得意先) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY

@@ -197,7 +197,7 @@ Partial Public Class mFrmSK3002
 				' not converted with CLng.
 				If gFrmプリント範囲.txt品番From.Text = "" And gFrmプリント範囲.txt品番to.Text >= "zzzzzzzzzzzzzzz" Then
 				Else
-					.gPara基本(C_委託T).blnWhereFlag = True
+					.gPara基本(26).blnWhereFlag = True
 					.gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
 					.gstrHINBANTo = gFrmプリント範囲.txt品番to.Text
 				End If
@@ -206,18 +206,18 @@ Partial Public Class mFrmSK3002
 			If gudt項目Data(17).mintFlag = 1 Then
 				If CLng(gFrmプリント範囲.txtカラーFrom.Text) = 0 And CLng(gFrmプリント範囲.txtカラーTo.Text) >= 999 Then
 				Else
-					.gPara基本(C_レポートF).blnWhereFlag = True
-					.gPara基本(C_レポートF).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
-					.gPara基本(C_レポートF).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
+					.gPara基本(27).blnWhereFlag = True
+					.gPara基本(27).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
+					.gPara基本(27).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
 				End If
 			End If
 			
 			If gudt項目Data(18).mintFlag = 1 Then
 				If CLng(gFrmプリント範囲.txtサイズFrom.Text) = 0 And CLng(gFrmプリント範囲.txtサイズTo.Text) >= 999 Then
 				Else
-					.gPara基本(C_レポートT).blnWhereFlag = True
-					.gPara基本(C_レポートT).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
-					.gPara基本(C_レポートT).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
+					.gPara基本(28).blnWhereFlag = True
+					.gPara基本(28).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
+					.gPara基本(28).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
 				End If
 			End If
 			
@@ -227,9 +227,9 @@ Partial Public Class mFrmSK3002
 				Else
 					If CLng(gFrmプリント範囲.txt季節From.Text) = 0 And CLng(gFrmプリント範囲.txt季節To.Text) >= 999 Then
 					Else
-						.gPara基本(C_レジF).blnWhereFlag = True
-						.gPara基本(C_レジF).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
-						.gPara基本(C_レジF).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
+						.gPara基本(29).blnWhereFlag = True
+						.gPara基本(29).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
+						.gPara基本(29).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
 					End If
 				End If
 			End If
@@ -380,7 +380,7 @@ Partial Public Class mFrmSK3002
 		With gFrm集計明細
 			
 			j = -1
-			.gPara基本(C_レジF).blnWhereFlag = True
+			.gPara基本(29).blnWhereFlag = True
 			.mudtKISETU_SET = New Integer() {}
 			.mintKISETU_Free_MAX = 0
 			.mblnKisetuFree = True

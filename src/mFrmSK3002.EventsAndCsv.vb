@@ -50,20 +50,18 @@ Partial Public Class mFrmSK3002
 
         gudtラジオボックス項目Data(intNO).mblnchkNm4Flag = CBool(strData(19))
         gudtラジオボックス項目Data(intNO).mintchkNm4_X = CInt(strData(20))
-        ' From here on, the named constants supply indices 21 to 30. For example, C_担当者F = 21 is
-        ' the Y position of the fourth check item and C_担当者T = 22 is its caption.
-        gudtラジオボックス項目Data(intNO).mintchkNm4_Y = CInt(strData(C_担当者F))
-        gudtラジオボックス項目Data(intNO).mstrchkNm4 = strData(C_担当者T)
+        gudtラジオボックス項目Data(intNO).mintchkNm4_Y = CInt(strData(21))
+        gudtラジオボックス項目Data(intNO).mstrchkNm4 = strData(22)
 
-        gudtラジオボックス項目Data(intNO).mblnchkNm5Flag = CBool(strData(C_クラスF))
-        gudtラジオボックス項目Data(intNO).mintchkNm5_X = CInt(strData(C_クラスT))
-        gudtラジオボックス項目Data(intNO).mintchkNm5_Y = CInt(strData(C_委託F))
-        gudtラジオボックス項目Data(intNO).mstrchkNm5 = strData(C_委託T)
+        gudtラジオボックス項目Data(intNO).mblnchkNm5Flag = CBool(strData(23))
+        gudtラジオボックス項目Data(intNO).mintchkNm5_X = CInt(strData(24))
+        gudtラジオボックス項目Data(intNO).mintchkNm5_Y = CInt(strData(25))
+        gudtラジオボックス項目Data(intNO).mstrchkNm5 = strData(26)
 
-        gudtラジオボックス項目Data(intNO).mblnchkNm6Flag = CBool(strData(C_レポートF))
-        gudtラジオボックス項目Data(intNO).mintchkNm6_X = CInt(strData(C_レポートT))
-        gudtラジオボックス項目Data(intNO).mintchkNm6_Y = CInt(strData(C_レジF))
-        gudtラジオボックス項目Data(intNO).mstrchkNm6 = strData(C_レジT)
+        gudtラジオボックス項目Data(intNO).mblnchkNm6Flag = CBool(strData(27))
+        gudtラジオボックス項目Data(intNO).mintchkNm6_X = CInt(strData(28))
+        gudtラジオボックス項目Data(intNO).mintchkNm6_Y = CInt(strData(29))
+        gudtラジオボックス項目Data(intNO).mstrchkNm6 = strData(30)
 
     End Sub
 
@@ -273,7 +271,7 @@ Partial Public Class mFrmSK3002
         Dim strFileName As String = Nothing
         Dim intStatus As Integer = Nothing
         With gobjCommDB
-            If .FncGET_MSG(C_委託T, C_委託T) Then
+            If .FncGET_MSG(26, 26) Then
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
             End If
         End With
@@ -300,7 +298,7 @@ Partial Public Class mFrmSK3002
                 If fncCSV_Write_Head() Then
                     If fncCSV_Write_Item() Then
                         With gobjCommDB
-                            If .FncGET_MSG(C_レポートF, C_レポートF) Then
+                            If .FncGET_MSG(27, 27) Then
                                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                             End If
                         End With
@@ -310,14 +308,14 @@ Partial Public Class mFrmSK3002
                 End If
             Case 1
                 With gobjCommDB
-                    If .FncGET_MSG(C_担当者F, C_担当者F) Then
+                    If .FncGET_MSG(21, 21) Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             Case 2
                 With gobjCommDB
-                    If .FncGET_MSG(C_担当者T, C_担当者T) Then
+                    If .FncGET_MSG(22, 22) Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With

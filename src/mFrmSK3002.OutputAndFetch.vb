@@ -52,7 +52,7 @@ Partial Public Class mFrmSK3002
             gintRbnFlag2 = 6
         End If
         Select Case e
-            Case 17                   'プリント項目選択
+            Case C_F設定              'プリント項目選択
 
                 ' The settings dialog is modal. Display mode 1 is redrawn on the range form only
                 ' after the dialog closes.
@@ -65,7 +65,7 @@ Partial Public Class mFrmSK3002
                     .CntFP.cntsubFP_Disp(1)
                 End With
 
-            Case 1 'フォームを閉じて、終了
+            Case C_F終了 'フォームを閉じて、終了
 
                 ' The value is copied back before gFrmプリント範囲.Close(), while the range form's field
                 ' can still be read. That form closes first, then this one.
@@ -73,7 +73,7 @@ Partial Public Class mFrmSK3002
                 gFrmプリント範囲.Close()
                 Close()
 
-            Case 5 'レポートプレビュー処理（Mode 1）
+            Case C_F印刷 'レポートプレビュー処理（Mode 1）
 
                 ' The check runs before subプリント実行処理 so that a failed check fetches nothing. The
                 ' fetch must finish before mdecRec_Cnt is tested.
@@ -89,7 +89,7 @@ Partial Public Class mFrmSK3002
                     End If
                 End If
 
-            Case 6   'レポート印刷処理
+            Case C_F即印刷   'レポート印刷処理
 
                 If fnc実行条件チェック() = True Then
                     subプリント実行処理()
@@ -101,16 +101,15 @@ Partial Public Class mFrmSK3002
                     End If
                 End If
 
-            Case 7 'レポートをPDFファイルで書き出し（Mode 3）
+            Case C_FＰＤＦ 'レポートをPDFファイルで書き出し（Mode 3）
 
                 If fnc実行条件チェック() = True Then
                     subプリント実行処理()
                     If mdecRec_Cnt > 0 Then
                         With gobjCommDB
-                            ' The message id C_レポートT is passed as both arguments. The display text
-                            ' changes only when the lookup returns True; otherwise the previous
-                            ' message stays.
-                            If .FncGET_MSG(C_レポートT, C_レポートT) = True Then
+                            ' The display text changes only when message 28 is found; otherwise
+                            ' the previous message stays.
+                            If .FncGET_MSG(28, 28) = True Then
                                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                             End If
                         End With
@@ -139,7 +138,7 @@ Partial Public Class mFrmSK3002
                     End If
                 End If
 
-            Case 8
+            Case C_FＣＳＶ
                 If fnc実行条件チェック() = True Then
                     subプリント実行処理()
                     If mdecRec_Cnt > 0 Then

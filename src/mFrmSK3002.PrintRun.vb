@@ -92,7 +92,7 @@ Partial Public Class mFrmSK3002
         Select Case intSTATUS
             Case 0 'ファイル選択のキャンセル
                 With gobjCommDB
-                    If .FncGET_MSG(C_レジF, C_レジF) = True Then
+                    If .FncGET_MSG(29, 29) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
@@ -100,7 +100,7 @@ Partial Public Class mFrmSK3002
 
             Case 1 '保存先フォルダー選択のキャンセル
                 With gobjCommDB
-                    If .FncGET_MSG(C_担当者F, C_担当者F) = True Then
+                    If .FncGET_MSG(21, 21) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
@@ -109,7 +109,7 @@ Partial Public Class mFrmSK3002
 
             Case 2 '大分類選択のキャンセル
                 With gobjCommDB
-                    If .FncGET_MSG(C_クラスF, C_クラスF) = True Then
+                    If .FncGET_MSG(23, 23) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
@@ -151,7 +151,7 @@ Partial Public Class mFrmSK3002
             .CntFP.cntsubFP_Disp(6)
 
             With gobjCommDB
-                If .FncGET_MSG(C_季節F, C_季節F) = True Then
+                If .FncGET_MSG(37, 37) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)

@@ -375,16 +375,16 @@ Partial Public Class mFrmSK3002
             .mstrHeaderNm18 = strData(18)
             .mstrHeaderNm19 = strData(19)
             .mstrHeaderNm20 = strData(20)
-            .mstrHeaderNm21 = strData(C_担当者F)
-            .mstrHeaderNm22 = strData(C_担当者T)
-            .mstrHeaderNm23 = strData(C_クラスF)
-            .mstrHeaderNm24 = strData(C_クラスT)
-            .mstrHeaderNm25 = strData(C_委託F)
-            .mstrHeaderNm26 = strData(C_委託T)
-            .mstrHeaderNm27 = strData(C_レポートF)
-            .mstrHeaderNm28 = strData(C_レポートT)
-            .mstrHeaderNm29 = strData(C_レジF)
-            .mstrHeaderNm30 = strData(C_レジT)
+            .mstrHeaderNm21 = strData(21)
+            .mstrHeaderNm22 = strData(22)
+            .mstrHeaderNm23 = strData(23)
+            .mstrHeaderNm24 = strData(24)
+            .mstrHeaderNm25 = strData(25)
+            .mstrHeaderNm26 = strData(26)
+            .mstrHeaderNm27 = strData(27)
+            .mstrHeaderNm28 = strData(28)
+            .mstrHeaderNm29 = strData(29)
+            .mstrHeaderNm30 = strData(30)
 
         End With
     End Sub
@@ -421,18 +421,18 @@ Partial Public Class mFrmSK3002
 
             .mblnchkNm4Flag = CBool(strData(19))
             .mintchkNm4_X = CInt(strData(20))
-            .mintchkNm4_Y = CInt(strData(C_担当者F))
-            .mstrchkNm4 = strData(C_担当者T)
+            .mintchkNm4_Y = CInt(strData(21))
+            .mstrchkNm4 = strData(22)
 
-            .mblnchkNm5Flag = CBool(strData(C_クラスF))
-            .mintchkNm5_X = CInt(strData(C_クラスT))
-            .mintchkNm5_Y = CInt(strData(C_委託F))
-            .mstrchkNm5 = strData(C_委託T)
+            .mblnchkNm5Flag = CBool(strData(23))
+            .mintchkNm5_X = CInt(strData(24))
+            .mintchkNm5_Y = CInt(strData(25))
+            .mstrchkNm5 = strData(26)
 
-            .mblnchkNm6Flag = CBool(strData(C_レポートF))
-            .mintchkNm6_X = CInt(strData(C_レポートT))
-            .mintchkNm6_Y = CInt(strData(C_レジF))
-            .mstrchkNm6 = strData(C_レジT)
+            .mblnchkNm6Flag = CBool(strData(27))
+            .mintchkNm6_X = CInt(strData(28))
+            .mintchkNm6_Y = CInt(strData(29))
+            .mstrchkNm6 = strData(30)
 
         End With
 

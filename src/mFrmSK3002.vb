@@ -402,18 +402,18 @@ Partial Public Class mFrmSK3002
             .CntHP.mcntHP_Init()
             ' Header slots are zero-based. Slot 3 is the store label and 4 its number, 5 and 6 the
             ' terminal, 7 and 8 the operator, and slot 11 the printer.
-            .CntHP.mcntHP_NAME(C_ヘッダー1 - 1) = gHeaderTitle
-            .CntHP.mcntHP_NAME(C_ヘッダー2 - 1) = gstrName
-            .CntHP.mcntHP_NAME(C_ヘッダー3 - 1) = gstrVER
-            .CntHP.mcntHP_NAME(C_ヘッダー4 - 1) = "店舗番号:"
+            .CntHP.mcntHP_NAME(0) = gHeaderTitle
+            .CntHP.mcntHP_NAME(1) = gstrName
+            .CntHP.mcntHP_NAME(2) = gstrVER
+            .CntHP.mcntHP_NAME(3) = "店舗番号:"
             ' "####0" prints zero as "0" and adds no leading zeros.
-            .CntHP.mcntHP_NAME(C_ヘッダー4) = Format(gintIni店舗, "####0")
-            .CntHP.mcntHP_NAME(C_ヘッダー4 + 1) = "端末番号:"
-            .CntHP.mcntHP_NAME(C_ヘッダー4 + 2) = Format(gintIni端末, "####0")
-            .CntHP.mcntHP_NAME(C_ヘッダー4 + 3) = "担当者:"
-            .CntHP.mcntHP_NAME(C_ヘッダー4 + 4) = Format(glngIni担当者, "####0")
+            .CntHP.mcntHP_NAME(4) = Format(gintIni店舗, "####0")
+            .CntHP.mcntHP_NAME(5) = "端末番号:"
+            .CntHP.mcntHP_NAME(6) = Format(gintIni端末, "####0")
+            .CntHP.mcntHP_NAME(7) = "担当者:"
+            .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
             If Len(mXml画面定義.Xmlプリンター.Trim()) > 0 Then
-                .CntHP.mcntHP_NAME(C_ヘッダー4 + 7) = mXml画面定義.Xmlプリンター
+                .CntHP.mcntHP_NAME(11) = mXml画面定義.Xmlプリンター
             End If
 
             .CntHP.mcntHP_Disp()
@@ -421,26 +421,26 @@ Partial Public Class mFrmSK3002
             .CntFP.mcntFP_Init()
 
             .CntFP.mcntFPintF_FUNC(0) = True
-            .CntFP.mcntFPintF_FUNC(1) = True
+            .CntFP.mcntFPintF_FUNC(C_F終了) = True
             .CntFP.mcntFPstrL_NAME(C_F終了) = "F1"
             .CntFP.mcntFPstrB_NAME(C_F終了) = "終了"
             .CntFP.mcntFPcolBColor(C_F終了) = Color.LightCoral
             .CntFP.mcntFPcolFColor(C_F終了) = Color.Black
 
-            .CntFP.mcntFPintF_FUNC(3) = False
+            .CntFP.mcntFPintF_FUNC(C_F中止) = False
             .CntFP.mcntFPstrL_NAME(C_F中止) = "F3"
             .CntFP.mcntFPstrB_NAME(C_F中止) = "中止"
             .CntFP.mcntFPcolBColor(C_F中止) = Color.LightPink
             .CntFP.mcntFPcolFColor(C_F中止) = Color.Red
 
-            .CntFP.mcntFPintF_FUNC(5) = True
+            .CntFP.mcntFPintF_FUNC(C_F印刷) = True
             .CntFP.mcntFPstrL_NAME(C_F印刷) = "F5"
             .CntFP.mcntFPstrB_NAME(C_F印刷) = "表示"
 
             .CntFP.mcntFPcolBColor(C_F印刷) = gcolB表示
             .CntFP.mcntFPcolFColor(C_F印刷) = gcolF表示
 
-            .CntFP.mcntFPintF_FUNC(6) = True
+            .CntFP.mcntFPintF_FUNC(C_F即印刷) = True
             .CntFP.mcntFPstrL_NAME(C_F即印刷) = "F6"
             .CntFP.mcntFPstrB_NAME(C_F即印刷) = "即印字"
             .CntFP.mcntFPcolBColor(C_F即印刷) = gcolB即印字
@@ -472,7 +472,7 @@ Partial Public Class mFrmSK3002
             Dim IntI As Integer
             ' Copies the enabled flags for keys 1 to 24 into Fkey. Both arrays must reach index
             ' 24.
-            For IntI = 1 To C_クラスT
+            For IntI = 1 To 24
                 .Fkey(IntI) = .CntFP.mcntFPintF_FUNC(IntI)
             Next
 
@@ -482,7 +482,7 @@ Partial Public Class mFrmSK3002
 
             ' Slot 8 is rewritten as five digits with leading zeros, so 42 shows as "00042", not
             ' "42" as above.
-            .CntHP.mcntHP_NAME(C_ヘッダー4 + 4) = Format(glngIni担当者, "00000")
+            .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
             .CntHP.mcntHP_Disp()
 
             ' These run after the copy above, so keys 3, 13 and 17 end up enabled in Fkey even
@@ -520,7 +520,7 @@ Partial Public Class mFrmSK3002
 
             ' The command-line argument is honoured only when the second radio group's flag equals
             ' 1. Otherwise the default chosen in Shown stays.
-            If .gudtラジオボックス項目Data(C_ラジオ2).mintFlag = C_ラジオ1 Then
+            If .gudtラジオボックス項目Data(C_ラジオ2).mintFlag = 1 Then
                 ' A string compared with Nothing is also true when it is empty, so a blank
                 ' argument counts as missing.
                 If gudtCommandData(1).mstrConnand = Nothing Then
