@@ -42,7 +42,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
     ''' <summary>
     ''' Counter for alternate-row shading. DataInitialize sets it to 0 before printing starts.
     ''' </summary>
-    Dim i As Integer = 1
+    Dim mintShadeCount As Integer = 1
 
 
 
@@ -55,7 +55,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
     ''' called. Rows added later are never fetched, and an empty table makes the first FetchData end
     ''' the report.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain.Rows.Count
+    Dim mintDetailMax As Integer = gdtbMain.Rows.Count
 
 
     Dim mintMaxPage As Integer                      '// 集計最大ページ
@@ -764,7 +764,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
         Fields.Add("F_NM_KEI")
 
         ' Restarts the alternating shading count used by Detail_Format.
-        i = 0                           ' 初期化をする(すべてのページを印字するとき。)
+        mintShadeCount = 0              ' 初期化をする(すべてのページを印字するとき。)
 
         mintPage = 0                         '// 現在のページをクリア
         mintGyo = 0                         '// 現在行をクリア
@@ -783,20 +783,17 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
 
         ' The progress maximum is the number of detail rows. FetchData moves the current position
         ' after each row.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
-    Private Sub RptSK3002_Out2_FetchData(ByVal sender As Object, _
+    Private Sub RptSK3002_Out_FetchData(ByVal sender As Object, _
                                ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) _
                                Handles MyBase.FetchData
 
-        Dim colCnt As Integer
-        colCnt = gdtbMain.Columns.Count '**カラム数の定義を行う**
         ' New Object(1) gives two elements, indexes 0 and 1, one for each key column.
         Dim oAryData() As Object = New Object(1) {}
         Dim oAry(1) As Object
         Dim DROW As DataRow     '**検索結果数**
-        Dim intGetLocField As Integer = 0
 
         Dim dte開始日付 As Date
         Dim dte終了日付 As Date
@@ -806,7 +803,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
         '　対象データの終端まで、ループするなら、EOFに_NO を設定
         '　繰り返しの最後のデータならば、eOF に _YES を設定
 
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -1052,15 +1049,15 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
         End If
 
 
-        Dim dte期間数 As Long = 0
+        Dim lng期間数 As Long = 0
 
         Select Case gintRbnFlag2
 
             Case 1
 
                 ' Daily mode reads the From date for both ends, so its period is one day.
-                dte開始日付 = CDate(CType(gFrmプリント範囲.txt日付From, System.Windows.Forms.TextBox).Text)
-                dte終了日付 = CDate(CType(gFrmプリント範囲.txt日付From, System.Windows.Forms.TextBox).Text)
+                dte開始日付 = CDate(gFrmプリント範囲.txt日付From.Text)
+                dte終了日付 = CDate(gFrmプリント範囲.txt日付From.Text)
 
             Case 2
 
@@ -1087,16 +1084,16 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
 
             Case 6
 
-                dte開始日付 = CDate(CType(gFrmプリント範囲.txt日付From, System.Windows.Forms.TextBox).Text)
+                dte開始日付 = CDate(gFrmプリント範囲.txt日付From.Text)
                 ' Period mode takes both ends from the print-range form. Its text boxes must hold
                 ' text CDate can parse, or CDate throws.
-                dte終了日付 = CDate(CType(gFrmプリント範囲.txt日付To, System.Windows.Forms.TextBox).Text)
+                dte終了日付 = CDate(gFrmプリント範囲.txt日付To.Text)
 
         End Select
         ' Inclusive day count: the days between the two dates plus one. A one-day range gives 1
         ' and a Monday-to-Sunday week gives 6 + 1 = 7. If gintRbnFlag2 is outside 1 to 6, neither
         ' date is assigned, both stay at the Date default, and the count is 1.
-        dte期間数 = DateDiff(DateInterval.Day, dte開始日付, dte終了日付, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
+        lng期間数 = DateDiff(DateInterval.Day, dte開始日付, dte終了日付, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
 
         '在庫高計
 
@@ -1106,7 +1103,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
         Else
             ' Days of stock = stock at selling price / (sales + markdowns) × days in the period.
             ' Example: 600,000 / (900,000 + 100,000) × 30 = 18.00.
-            Fields("ZAIKO_K_DAYS").Value = Format((CDec(mRow_Main("ZAIKO_UKEI")) / (CDec(mRow_Main("URI_KIN")) + CDec(mRow_Main("URI_NEBIK")))) * dte期間数, "#,##0.00")
+            Fields("ZAIKO_K_DAYS").Value = Format((CDec(mRow_Main("ZAIKO_UKEI")) / (CDec(mRow_Main("URI_KIN")) + CDec(mRow_Main("URI_NEBIK")))) * lng期間数, "#,##0.00")
 
         End If
         '在庫売価計
@@ -1128,9 +1125,9 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
         ' Mid(…, 1, 3) and Mid(…, 4, 5) take apart the key built in FetchData. Backslashes
         ' separate bookmark levels, so a name that holds "\" adds an extra level.
         Detail.AddBookmark("(事業所：" & Mid(Me.txtTENPO_KEY.Text, 1, 3) & ")\(店舗：" & Mid(Me.txtTENPO_KEY.Text, 4, 5) & ")" & Me.lblH_TENPO_NM.Text & "\(ﾌﾞﾗﾝﾄﾞ：" & Me.txtMAKER_NM.Text & ")")
-        ' DataInitialize sets i to 0, so the first detail row and every second one after it are
-        ' shaded. The count runs across store groups and does not restart per group.
-        If i Mod 2 = 0 Then
+        ' DataInitialize sets mintShadeCount to 0, so the first detail row and every second one
+        ' after it are shaded. The count runs across store groups and does not restart per group.
+        If mintShadeCount Mod 2 = 0 Then
             Detail.BackColor = System.Drawing.Color.Gainsboro
         Else
             ' Nothing is the empty color, so odd rows get no fill.
@@ -1138,7 +1135,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
         End If
 
 
-        i = i + 1
+        mintShadeCount = mintShadeCount + 1
 
     End Sub
     ''' <summary>
@@ -1306,7 +1303,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
             Me.txtTENPO_RIEKI_RITU.Text = Format(((CDec(Me.txtTENPO_URI_KIN.Text) - CDec(Me.txtTENPO_URI_DKEI.Text)) / CDec(Me.txtTENPO_URI_KIN.Text)) * 100, "###0.00") & "%"
         End If
 
-        Dim dte期間数 As Long = 0
+        Dim lng期間数 As Long = 0
 
         ' Same period rules as FetchData. The two Select blocks must stay alike, or the detail and
         ' footer days of stock will use different day counts.
@@ -1314,8 +1311,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
 
             Case 1
 
-                dte開始日付 = CDate(CType(gFrmプリント範囲.txt日付From, System.Windows.Forms.TextBox).Text)
-                dte終了日付 = CDate(CType(gFrmプリント範囲.txt日付From, System.Windows.Forms.TextBox).Text)
+                dte開始日付 = CDate(gFrmプリント範囲.txt日付From.Text)
+                dte終了日付 = CDate(gFrmプリント範囲.txt日付From.Text)
 
             Case 2
 
@@ -1339,18 +1336,18 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
 
             Case 6
 
-                dte開始日付 = CDate(CType(gFrmプリント範囲.txt日付From, System.Windows.Forms.TextBox).Text)
-                dte終了日付 = CDate(CType(gFrmプリント範囲.txt日付To, System.Windows.Forms.TextBox).Text)
+                dte開始日付 = CDate(gFrmプリント範囲.txt日付From.Text)
+                dte終了日付 = CDate(gFrmプリント範囲.txt日付To.Text)
 
         End Select
-        dte期間数 = DateDiff(DateInterval.Day, dte開始日付, dte終了日付, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
+        lng期間数 = DateDiff(DateInterval.Day, dte開始日付, dte終了日付, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
 
         '在庫高計
         'ZAIKO_K_DAYS
         If CDec(Me.txtTENPO_ZAIKO_UKEI.Text) = 0 Or (CDec(Me.txtTENPO_URI_KIN.Text) + CDec(Me.txtTENPO_URI_NEBIK.Text)) = 0 Then
             Me.txtTENPO_ZAIKO_K_DAYS.Text = Format(0, "#,##0.00")
         Else
-            Me.txtTENPO_ZAIKO_K_DAYS.Text = Format((CDec(Me.txtTENPO_ZAIKO_UKEI.Text) / (CDec(Me.txtTENPO_URI_KIN.Text) + CDec(Me.txtTENPO_URI_NEBIK.Text))) * dte期間数, "#,##0.00")
+            Me.txtTENPO_ZAIKO_K_DAYS.Text = Format((CDec(Me.txtTENPO_ZAIKO_UKEI.Text) / (CDec(Me.txtTENPO_URI_KIN.Text) + CDec(Me.txtTENPO_URI_NEBIK.Text))) * lng期間数, "#,##0.00")
 
         End If
         ' 追加 End 2004.11.24
@@ -1368,7 +1365,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
         Dim intJ As Integer
         Dim strSort As String = " POSY "
         '' プリント設定
-        Call subdtbTilet_New_Set(dtbTitle)
+        Call subdtbTitle_New_Set(dtbTitle)
         ' -1 means no rows. Sub検索条件格納 adds one for each row it appends, so intmax ends as the
         ' index of the last row. With no conditions, Sub検索条件設定 does not loop.
         intmax = -1
@@ -1463,7 +1460,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
     ''' This works because the column collection falls back to a case-insensitive match when no
     ''' exact name exists.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
         ' Clear removes rows only. Running this twice on one table would throw on the duplicate
         ' column names.
         dtbtitle.Clear()
@@ -1502,8 +1499,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         ' The name prints with every "*" removed.
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt店舗From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt店舗To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt店舗From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt店舗To.Text
                         ' A TOFLAG of 1 later shows the To value and its separator label.
                         ' Otherwise only the From value appears.
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
@@ -1533,8 +1530,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                             rowTitle("POSY") = .gudt項目Data(j).mintPosY
                             rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                            rowTitle("FROM") = CType(gFrmプリント範囲.txt年月From, System.Windows.Forms.TextBox).Text
-                            rowTitle("TO") = CType(gFrmプリント範囲.txt年月To, System.Windows.Forms.TextBox).Text
+                            rowTitle("FROM") = gFrmプリント範囲.txt年月From.Text
+                            rowTitle("TO") = gFrmプリント範囲.txt年月To.Text
                             rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
 
                             dtbTitle.Rows.Add(rowTitle)
@@ -1551,8 +1548,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt日付From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt日付To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt日付From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt日付To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
 
                         dtbTitle.Rows.Add(rowTitle)
@@ -1569,8 +1566,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt大分類From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt大分類To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt大分類From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt大分類To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1586,8 +1583,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt分類From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt分類To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt分類From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt分類To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1602,8 +1599,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt部門From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt部門To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt部門From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt部門To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1630,8 +1627,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt仕入先From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt仕入先To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt仕入先From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt仕入先To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1656,8 +1653,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txtメーカーFrom, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txtメーカーTo, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txtメーカーFrom.Text
+                        rowTitle("TO") = gFrmプリント範囲.txtメーカーTo.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1684,8 +1681,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt商品From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt商品To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt商品From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt商品To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1701,8 +1698,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt得意先From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt得意先To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt得意先From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt得意先To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1717,8 +1714,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt担当者From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt担当者To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt担当者From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt担当者To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1736,8 +1733,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txtクラスFrom, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txtクラスTo, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txtクラスFrom.Text
+                        rowTitle("TO") = gFrmプリント範囲.txtクラスTo.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1753,8 +1750,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt委託From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt委託To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt委託From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt委託To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1770,8 +1767,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txtレポートFrom, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txtレポートTo, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txtレポートFrom.Text
+                        rowTitle("TO") = gFrmプリント範囲.txtレポートTo.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1787,8 +1784,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txtレジFrom, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txtレジTo, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txtレジFrom.Text
+                        rowTitle("TO") = gFrmプリント範囲.txtレジTo.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1804,8 +1801,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt品番From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt品番to, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt品番From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt品番to.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1821,8 +1818,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txtカラーFrom, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txtカラーTo, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txtカラーFrom.Text
+                        rowTitle("TO") = gFrmプリント範囲.txtカラーTo.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1838,8 +1835,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txtサイズFrom, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txtサイズTo, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txtサイズFrom.Text
+                        rowTitle("TO") = gFrmプリント範囲.txtサイズTo.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1854,8 +1851,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt季節From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt季節To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt季節From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt季節To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
@@ -1882,8 +1879,8 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
                         rowTitle("NAME") = Replace(.gudt項目Data(j).mstrName, "*", "")
 
-                        rowTitle("FROM") = CType(gFrmプリント範囲.txt年月日From, System.Windows.Forms.TextBox).Text
-                        rowTitle("TO") = CType(gFrmプリント範囲.txt年月日To, System.Windows.Forms.TextBox).Text
+                        rowTitle("FROM") = gFrmプリント範囲.txt年月日From.Text
+                        rowTitle("TO") = gFrmプリント範囲.txt年月日To.Text
                         rowTitle("TOFLAG") = .gudt項目Data(j).mintToTxtFlag
                         dtbTitle.Rows.Add(rowTitle)
 
