@@ -25,43 +25,42 @@ Partial Public Class mFrmSK3002
     ''' </summary>
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
-        Dim intNO As Integer = intI
-        gudtラジオボックス項目Data(intNO).mintFlag = CInt(strData(1))
-        gudtラジオボックス項目Data(intNO).mstrGbxNm = strData(2)
-        gudtラジオボックス項目Data(intNO).mintLocationX = CInt(strData(3))
-        gudtラジオボックス項目Data(intNO).mintLocationY = CInt(strData(4))
-        gudtラジオボックス項目Data(intNO).mintSizeWidth = CInt(strData(5))
-        gudtラジオボックス項目Data(intNO).mintSizeHeight = CInt(strData(6))
+        gudtラジオボックス項目Data(intI).mintFlag = CInt(strData(1))
+        gudtラジオボックス項目Data(intI).mstrGbxNm = strData(2)
+        gudtラジオボックス項目Data(intI).mintLocationX = CInt(strData(3))
+        gudtラジオボックス項目Data(intI).mintLocationY = CInt(strData(4))
+        gudtラジオボックス項目Data(intI).mintSizeWidth = CInt(strData(5))
+        gudtラジオボックス項目Data(intI).mintSizeHeight = CInt(strData(6))
 
-        gudtラジオボックス項目Data(intNO).mblnchkNm1Flag = CBool(strData(7))
-        gudtラジオボックス項目Data(intNO).mintchkNm1_X = CInt(strData(8))
-        gudtラジオボックス項目Data(intNO).mintchkNm1_Y = CInt(strData(9))
-        gudtラジオボックス項目Data(intNO).mstrchkNm1 = strData(10)
+        gudtラジオボックス項目Data(intI).mblnchkNm1Flag = CBool(strData(7))
+        gudtラジオボックス項目Data(intI).mintchkNm1_X = CInt(strData(8))
+        gudtラジオボックス項目Data(intI).mintchkNm1_Y = CInt(strData(9))
+        gudtラジオボックス項目Data(intI).mstrchkNm1 = strData(10)
 
-        gudtラジオボックス項目Data(intNO).mblnchkNm2Flag = CBool(strData(11))
-        gudtラジオボックス項目Data(intNO).mintchkNm2_X = CInt(strData(12))
-        gudtラジオボックス項目Data(intNO).mintchkNm2_Y = CInt(strData(13))
-        gudtラジオボックス項目Data(intNO).mstrchkNm2 = strData(14)
+        gudtラジオボックス項目Data(intI).mblnchkNm2Flag = CBool(strData(11))
+        gudtラジオボックス項目Data(intI).mintchkNm2_X = CInt(strData(12))
+        gudtラジオボックス項目Data(intI).mintchkNm2_Y = CInt(strData(13))
+        gudtラジオボックス項目Data(intI).mstrchkNm2 = strData(14)
 
-        gudtラジオボックス項目Data(intNO).mblnchkNm3Flag = CBool(strData(15))
-        gudtラジオボックス項目Data(intNO).mintchkNm3_X = CInt(strData(16))
-        gudtラジオボックス項目Data(intNO).mintchkNm3_Y = CInt(strData(17))
-        gudtラジオボックス項目Data(intNO).mstrchkNm3 = strData(18)
+        gudtラジオボックス項目Data(intI).mblnchkNm3Flag = CBool(strData(15))
+        gudtラジオボックス項目Data(intI).mintchkNm3_X = CInt(strData(16))
+        gudtラジオボックス項目Data(intI).mintchkNm3_Y = CInt(strData(17))
+        gudtラジオボックス項目Data(intI).mstrchkNm3 = strData(18)
 
-        gudtラジオボックス項目Data(intNO).mblnchkNm4Flag = CBool(strData(19))
-        gudtラジオボックス項目Data(intNO).mintchkNm4_X = CInt(strData(20))
-        gudtラジオボックス項目Data(intNO).mintchkNm4_Y = CInt(strData(21))
-        gudtラジオボックス項目Data(intNO).mstrchkNm4 = strData(22)
+        gudtラジオボックス項目Data(intI).mblnchkNm4Flag = CBool(strData(19))
+        gudtラジオボックス項目Data(intI).mintchkNm4_X = CInt(strData(20))
+        gudtラジオボックス項目Data(intI).mintchkNm4_Y = CInt(strData(21))
+        gudtラジオボックス項目Data(intI).mstrchkNm4 = strData(22)
 
-        gudtラジオボックス項目Data(intNO).mblnchkNm5Flag = CBool(strData(23))
-        gudtラジオボックス項目Data(intNO).mintchkNm5_X = CInt(strData(24))
-        gudtラジオボックス項目Data(intNO).mintchkNm5_Y = CInt(strData(25))
-        gudtラジオボックス項目Data(intNO).mstrchkNm5 = strData(26)
+        gudtラジオボックス項目Data(intI).mblnchkNm5Flag = CBool(strData(23))
+        gudtラジオボックス項目Data(intI).mintchkNm5_X = CInt(strData(24))
+        gudtラジオボックス項目Data(intI).mintchkNm5_Y = CInt(strData(25))
+        gudtラジオボックス項目Data(intI).mstrchkNm5 = strData(26)
 
-        gudtラジオボックス項目Data(intNO).mblnchkNm6Flag = CBool(strData(27))
-        gudtラジオボックス項目Data(intNO).mintchkNm6_X = CInt(strData(28))
-        gudtラジオボックス項目Data(intNO).mintchkNm6_Y = CInt(strData(29))
-        gudtラジオボックス項目Data(intNO).mstrchkNm6 = strData(30)
+        gudtラジオボックス項目Data(intI).mblnchkNm6Flag = CBool(strData(27))
+        gudtラジオボックス項目Data(intI).mintchkNm6_X = CInt(strData(28))
+        gudtラジオボックス項目Data(intI).mintchkNm6_Y = CInt(strData(29))
+        gudtラジオボックス項目Data(intI).mstrchkNm6 = strData(30)
 
     End Sub
 
@@ -71,41 +70,40 @@ Partial Public Class mFrmSK3002
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
 
-        Dim intNO As Integer = intI
         '-------------------------------------------------------------------------------
         '   項目定義体への変換
         '-------------------------------------------------------------------------------
-        gudt項目Data(intNO).mstrName = strData(1)                   '1.項目名
-        gudt項目Data(intNO).mintFlag = CInt(strData(2))             '2.項目型
-        gudt項目Data(intNO).mintKey = CInt(strData(3))              '4.キー区分
-        gudt項目Data(intNO).mintPosX = CInt(strData(4))             '5.表示Ｘ座標
-        gudt項目Data(intNO).mintPosY = CInt(strData(5))             '6.表示Ｙ座標
-        gudt項目Data(intNO).mintIndex = CInt(strData(6))            '8.カーソル遷移順位
-        gudt項目Data(intNO).mintTabStop = CInt(strData(7))          '9.タブストップ 
-        gudt項目Data(intNO).mintHome = CInt(strData(8))             '初期カーソル位置
-        gudt項目Data(intNO).mintOrder = CInt(strData(9))            '10.起動時表示順位
-        gudt項目Data(intNO).mintNoteFlag = CInt(strData(10))        '11.注釈表示
-        gudt項目Data(intNO).mstrNoteContents = strData(11)          '11.注釈
+        gudt項目Data(intI).mstrName = strData(1)                   '1.項目名
+        gudt項目Data(intI).mintFlag = CInt(strData(2))             '2.項目型
+        gudt項目Data(intI).mintKey = CInt(strData(3))              '4.キー区分
+        gudt項目Data(intI).mintPosX = CInt(strData(4))             '5.表示Ｘ座標
+        gudt項目Data(intI).mintPosY = CInt(strData(5))             '6.表示Ｙ座標
+        gudt項目Data(intI).mintIndex = CInt(strData(6))            '8.カーソル遷移順位
+        gudt項目Data(intI).mintTabStop = CInt(strData(7))          '9.タブストップ 
+        gudt項目Data(intI).mintHome = CInt(strData(8))             '初期カーソル位置
+        gudt項目Data(intI).mintOrder = CInt(strData(9))            '10.起動時表示順位
+        gudt項目Data(intI).mintNoteFlag = CInt(strData(10))        '11.注釈表示
+        gudt項目Data(intI).mstrNoteContents = strData(11)          '11.注釈
         ' Only item type 1 takes its CSV-output flag from the row. Every other type is forced to 0
         ' whatever field 12 holds.
-        If gudt項目Data(intNO).mintFlag = 1 Then
-            gudt項目Data(intNO).mintToTxtFlag = CInt(strData(12))   '1.CSV書出時出力
+        If gudt項目Data(intI).mintFlag = 1 Then
+            gudt項目Data(intI).mintToTxtFlag = CInt(strData(12))   '1.CSV書出時出力
         Else
-            gudt項目Data(intNO).mintToTxtFlag = 0               '1.CSV書出時非出力
+            gudt項目Data(intI).mintToTxtFlag = 0               '1.CSV書出時非出力
         End If
         ' Item 16 keeps its initial values as trimmed strings. Every other item converts them with
         ' CLng, so an empty or non-numeric field 13 or 14 throws there.
         If intI = 16 Then
-            gudt項目Data(intNO).mstrInitFrom = strData(13).Trim     '初期値
-            gudt項目Data(intNO).mstrInitTo = strData(14).Trim      '初期値
+            gudt項目Data(intI).mstrInitFrom = strData(13).Trim     '初期値
+            gudt項目Data(intI).mstrInitTo = strData(14).Trim      '初期値
         Else
-            gudt項目Data(intNO).mlngInitFrom = CLng(strData(13))     '初期値
-            gudt項目Data(intNO).mlngInitTo = CLng(strData(14))      '初期値
+            gudt項目Data(intI).mlngInitFrom = CLng(strData(13))     '初期値
+            gudt項目Data(intI).mlngInitTo = CLng(strData(14))      '初期値
         End If
-        gudt項目Data(intNO).mintNnsMaxByte = CInt(strData(15))      'ﾆｯｽｳﾝ項目用最大ﾊﾞｲﾄ数
-        gudt項目Data(intNO).mintCopyFlag = CInt(strData(16))        'ｺﾋﾟｰ対象
-        gudt項目Data(intNO).mstrMemo1 = strData(17)                 'ﾒﾓ
-        gudt項目Data(intNO).mstrMemo2 = strData(18)                 'ﾒﾓ
+        gudt項目Data(intI).mintNnsMaxByte = CInt(strData(15))      'ﾆｯｽｳﾝ項目用最大ﾊﾞｲﾄ数
+        gudt項目Data(intI).mintCopyFlag = CInt(strData(16))        'ｺﾋﾟｰ対象
+        gudt項目Data(intI).mstrMemo1 = strData(17)                 'ﾒﾓ
+        gudt項目Data(intI).mstrMemo2 = strData(18)                 'ﾒﾓ
     End Sub
 
     Public Sub New()
@@ -118,7 +116,6 @@ Partial Public Class mFrmSK3002
     ''' exist.
     ''' </summary>
     Private Sub subGetSnameNM()
-        Dim strName As String = ""
         Dim pKey(1) As DataColumn
         pKey(0) = gdtbSname.Columns.Add("MAIN", GetType(Integer))
         pKey(1) = gdtbSname.Columns.Add("SUB", GetType(Long))
@@ -268,7 +265,6 @@ Partial Public Class mFrmSK3002
     End Sub
 
     Private Sub subＣＳＶ書出処理()
-        Dim strFileName As String = Nothing
         Dim intStatus As Integer = Nothing
         With gobjCommDB
             If .FncGET_MSG(26, 26) Then
@@ -288,7 +284,6 @@ Partial Public Class mFrmSK3002
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         Call gobjCommDB.pfcCSV_Write_Main()
-        strFileName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         ' Status 0 writes the header, then the items. The chosen folder is remembered for next
         ' time only when both succeed. Statuses 1, 2 and any other value each show their own

@@ -334,22 +334,22 @@ Partial Public Class mFrmSK3002
     ''' <remarks></remarks>
     Private Sub subdtbData_To_dtbTenpoTotal_Syori(ByVal Type As Integer)
         ' Both cases read gudtOutTable_1; Type is only passed on. Any other Type adds nothing.
-        Dim lngIDX As Integer
-        Dim lngROWCNT As Integer
+        Dim intIDX As Integer
+        Dim intROWCNT As Integer
 
         With gFrm集計明細
             '店小計追加
             Select Case Type
                 Case 1
                     ' The row count is read once before the loop.
-                    lngROWCNT = .gudtOutTable_1.Rows.Count
-                    For lngIDX = 0 To lngROWCNT - 1
-                        Call subRowData_Syori_TenpoTotal(1, .gudtOutTable_1.Rows(lngIDX))
+                    intROWCNT = .gudtOutTable_1.Rows.Count
+                    For intIDX = 0 To intROWCNT - 1
+                        Call subRowData_Syori_TenpoTotal(1, .gudtOutTable_1.Rows(intIDX))
                     Next
                 Case 2
-                    lngROWCNT = .gudtOutTable_1.Rows.Count
-                    For lngIDX = 0 To lngROWCNT - 1
-                        Call subRowData_Syori_TenpoTotal(2, .gudtOutTable_1.Rows(lngIDX))
+                    intROWCNT = .gudtOutTable_1.Rows.Count
+                    For intIDX = 0 To intROWCNT - 1
+                        Call subRowData_Syori_TenpoTotal(2, .gudtOutTable_1.Rows(intIDX))
                     Next
             End Select
         End With

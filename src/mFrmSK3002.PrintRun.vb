@@ -71,7 +71,6 @@ Partial Public Class mFrmSK3002
     '*	履歴：
     '************************************************************************************************
     Private Function subPDFFile_Out() As Integer
-        Dim strWRITE_FILE_NAME As String
         Dim intSTATUS As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -84,7 +83,6 @@ Partial Public Class mFrmSK3002
         ' mintCSV_Write_Status.
         gobjCommDB.pfcCSV_Write_Main()
 
-        strWRITE_FILE_NAME = gobjCommDB.mstrCSV_Write_File_Name
         intSTATUS = gobjCommDB.mintCSV_Write_Status
         ' Every status, including success, writes a message to the function key panel. Statuses
         ' other than 0, 1 and 2 use message 20. The status is returned unchanged so the caller
@@ -378,7 +376,6 @@ Partial Public Class mFrmSK3002
         subその他行計算(intFromRank)
 
         '指定順位までを取得
-        dtbTop = New DataTable
         dtbTop = gdtbMain.Clone()
         For i = 0 To gdtbMain.Rows.Count - 1
             dtrRow = gdtbMain.Rows(i)

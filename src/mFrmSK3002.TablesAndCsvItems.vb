@@ -72,8 +72,8 @@ Partial Public Class mFrmSK3002
     ''' </summary>
     Private Sub subdtbData_To_dtbMain_Syori(ByVal Type As Integer)
         With gFrm集計明細
-            For lngIDX As Integer = 0 To .gudtOutTable_1.Rows.Count - 1
-                Call subRowData_Syori(Type, .gudtOutTable_1.Rows(lngIDX))
+            For intIDX As Integer = 0 To .gudtOutTable_1.Rows.Count - 1
+                Call subRowData_Syori(Type, .gudtOutTable_1.Rows(intIDX))
             Next
         End With
     End Sub
@@ -83,7 +83,7 @@ Partial Public Class mFrmSK3002
     ''' amounts and ratios that the report prints for the same row.
     ''' </summary>
     Private Function fncCSV_Write_Item() As Boolean
-        Dim intDays As Long = fnc期間日数()
+        Dim lngDays As Long = fnc期間日数()
         For Each drMain As DataRow In gdtbMain.Rows
             Dim intGrup As Integer = CInt(drMain("GRUP"))
             Dim intTenpo As Integer = CInt(drMain("TENPO"))
@@ -115,7 +115,7 @@ Partial Public Class mFrmSK3002
             Dim decZaiko As Decimal = CDec(drMain("ZAIKO_UKEI"))
             Dim decDays As Decimal = 0
             If decZaiko <> 0 And decUri + CDec(drMain("URI_NEBIK")) <> 0 Then
-                decDays = decZaiko / (decUri + CDec(drMain("URI_NEBIK"))) * intDays
+                decDays = decZaiko / (decUri + CDec(drMain("URI_NEBIK"))) * lngDays
             End If
             Dim strValue() As String = { _
                 strCd, strNm, If(CInt(drMain("RANK")) = 9999, "", CStr(drMain("RANK"))), strMaker, _
@@ -153,25 +153,25 @@ Partial Public Class mFrmSK3002
 
     ''' <summary>Days in this year's period of the chosen mode, counted as the report counts them.</summary>
     Private Function fnc期間日数() As Long
-        Dim lngFrom As Integer
-        Dim lngTo As Integer
+        Dim intFrom As Integer
+        Dim intTo As Integer
         With gobj日付管理
             Select Case gintRbnFlag2
                 Case 1
                     Return 1
                 Case 2
-                    lngFrom = .mintStart週日付 : lngTo = .mintEnd週日付
+                    intFrom = .mintStart週日付 : intTo = .mintEnd週日付
                 Case 3
-                    lngFrom = .mintStart月日付 : lngTo = .mintEnd月日付
+                    intFrom = .mintStart月日付 : intTo = .mintEnd月日付
                 Case 4
-                    lngFrom = .mintStart４半日付 : lngTo = .mintEnd４半日付
+                    intFrom = .mintStart４半日付 : intTo = .mintEnd４半日付
                 Case 5
-                    lngFrom = .mintStart年日付 : lngTo = .mintEnd年日付
+                    intFrom = .mintStart年日付 : intTo = .mintEnd年日付
                 Case Else
                     Return DateDiff(DateInterval.Day, CDate(gFrmプリント範囲.txt日付From.Text), CDate(gFrmプリント範囲.txt日付To.Text)) + 1
             End Select
         End With
-        Return DateDiff(DateInterval.Day, CDate(Format(lngFrom, "0000/00/00")), CDate(Format(lngTo, "0000/00/00"))) + 1
+        Return DateDiff(DateInterval.Day, CDate(Format(intFrom, "0000/00/00")), CDate(Format(intTo, "0000/00/00"))) + 1
     End Function
 
 End Class

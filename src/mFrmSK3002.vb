@@ -310,7 +310,7 @@ Partial Public Class mFrmSK3002
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
 
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
-        gintInt複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
+        gintIni複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
 
         '共通環境部分追加対応　2017
