@@ -1507,7 +1507,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 11) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
@@ -1605,7 +1605,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 11) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
@@ -1633,7 +1633,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 11) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
@@ -1659,7 +1659,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 11) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY
@@ -1857,7 +1857,7 @@ Public Class RptSK3002_Out '// クラス名をシート名と合わして下さ�
                         dtbTitle.Rows.Add(rowTitle)
 
                     End If
-                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 10) Then
+                    If (.gudt項目Data(j).mintFlag = 10) Or (.gudt項目Data(j).mintFlag = 11) Then
                         intJ = intJ + 1
                         rowTitle = dtbTitle.NewRow()
                         rowTitle("POSY") = .gudt項目Data(j).mintPosY

@@ -55,6 +55,16 @@ Public Class ReportTests
         Assert.Contains("10|東京事業部|[事業部計]|7,600|5,600|100.00%|2,000|100.00%|2,100|159.21%|6,100|100.00%|6,000|100.00%|12,100|3,120|100.00%|25.79%|41.95", PageLines(lstPages(2)))
     End Sub
 
+    ''' <summary>Flag 11 in the screen definition is a free choice as 10 is: the conditions list it.</summary>
+    <Fact>
+    Public Sub StoresChosenWithFlag11AreListedAsFreeChoice()
+        PrepareWithScreen(Function(s) Regex.Replace(s, "(<Xml店舗>Dummy,[^,]*,)0010", "${1}0011"), SampleData.Rows)
+        Dim lstPages As New List(Of Page)
+        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), EnterAndPress(5), TakePages(lstPages),
+                   Act(Sub() PressKey(gFrmプリント範囲, 1)))
+        Assert.Contains(PageLines(lstPages(0)), Function(l) l.StartsWith("店舗コード:|自由選択|"))
+    End Sub
+
     ''' <summary>F6 prints to the default printer: the PDF printer that .ci/run sets up writes each job to $HOME/PDF.</summary>
     <Fact>
     Public Sub F6PrintsEveryPageOfTheReport()
