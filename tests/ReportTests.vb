@@ -30,6 +30,14 @@ Public Class ReportTests
                                                                End Function}
     End Function
 
+    ''' <summary>Starts the program, enters as EnterAndPress does, presses F5, and returns the pages of the preview.</summary>
+    Private Shared Function PreviewPages() As List(Of Page)
+        Dim lstPages As New List(Of Page)
+        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), EnterAndPress(5), TakePages(lstPages),
+                   Act(Sub() PressKey(gFrmプリント範囲, 1)))
+        Return lstPages
+    End Function
+
     ''' <summary>The texts of a page, a line for each height, left to right, joined by "|".</summary>
     Private Shared Function PageLines(ByVal pg As Page) As List(Of String)
         Return pg.Items.Where(Function(i) i.Kind = "Text").GroupBy(Function(i) i.Bounds.Y).OrderBy(Function(g) g.Key) _
@@ -39,9 +47,7 @@ Public Class ReportTests
     <Fact>
     Public Sub PreviewShowsEachStoreOnItsPageWithItsLinesFooterAndConditions()
         TestHelper.Prepare(SampleData.Rows)
-        Dim lstPages As New List(Of Page)
-        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), EnterAndPress(5), TakePages(lstPages),
-                   Act(Sub() PressKey(gFrmプリント範囲, 1)))
+        Dim lstPages As List(Of Page) = PreviewPages()
         Assert.Equal(4, lstPages.Count)
         Dim lstLines As List(Of String) = PageLines(lstPages(0))
         Assert.Contains("店舗コード:|自由選択|期間指定      月　次|Ver 1.0.0", lstLines)
@@ -59,9 +65,7 @@ Public Class ReportTests
     <Fact>
     Public Sub StoresChosenWithFlag11AreListedAsFreeChoice()
         PrepareWithScreen(Function(s) Regex.Replace(s, "(<Xml店舗>Dummy,[^,]*,)0010", "${1}0011"), SampleData.Rows)
-        Dim lstPages As New List(Of Page)
-        RunProgram("3", WaitFor(Function() gFrmプリント範囲.Visible), EnterAndPress(5), TakePages(lstPages),
-                   Act(Sub() PressKey(gFrmプリント範囲, 1)))
+        Dim lstPages As List(Of Page) = PreviewPages()
         Assert.Contains(PageLines(lstPages(0)), Function(l) l.StartsWith("店舗コード:|自由選択|"))
     End Sub
 
